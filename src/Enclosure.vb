@@ -203,7 +203,7 @@ Public Class TabDetailsObj
     Public Definitions As String = ""
     Public SelectedSearchIndex As Integer = 1
     Public TabPage As Windows.Forms.TabPage
-    Public solsaTixFileThread As Integer
+    Public uCalcFileThread As Integer
     Public nth As Integer = -1 'obsolete
     Public OccurenceCount As Integer
     Public FileName As String

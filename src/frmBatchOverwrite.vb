@@ -53,8 +53,8 @@ Public Class frmBatchOverwrite
         ' Runs only while visible, so calls made before the form is shown don't update the
         ' previews or set SettingChanged.
         If Not Me.Visible Then Exit Sub ' The backup file name formula IS accurate during batch overwrite mode
-        lblBackupFileName.Text = solsaTixVBNET.ucEvalStr(txtBackupFileNameFormula.Text, 0, frmSearch.solsaTixFMP)
-        lblStatsFileName.Text = solsaTixVBNET.ucEvalStr(txtStatsFileFormula.Text, 0, frmSearch.solsaTixFMP)
+        lblBackupFileName.Text = uCalcVBNET.ucEvalStr(txtBackupFileNameFormula.Text, 0, frmSearch.uCalcFMP)
+        lblStatsFileName.Text = uCalcVBNET.ucEvalStr(txtStatsFileFormula.Text, 0, frmSearch.uCalcFMP)
         ' Any checkbox toggle or Ok click marks the settings as changed, even if the value ends up
         ' the same.
         SettingChanged = True

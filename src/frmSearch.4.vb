@@ -203,7 +203,6 @@ Partial Public Class frmSearch
 
     End Sub
 
-    Private Property FindMode As FindModeEnum
 
     ''' <summary>
     ''' LastDirection is -1 for previous and 1 for next, and the tooltip wording is swapped to

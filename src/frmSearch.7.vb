@@ -4,7 +4,7 @@ Partial Public Class frmSearch
     Inherits Form
 
     Public Sub TimeStamp(ByVal Expr As Integer)
-        ucReturnStr(Expr, Format(Now(), ucArgStr(Expr, 1)))
+        uCalcVBNET.ucReturnStr(Expr, Format(Now(), ucArgStr(Expr, 1)))
     End Sub
     Private Sub Transform(ByVal Expr As Integer)
         Dim SearchExpr As String
@@ -18,7 +18,7 @@ Partial Public Class frmSearch
         Transformation = ucArgLng(Expr, 2)
         Highlight = ucArgLng(Expr, 3)
 
-        ErrorString = uCalcStr(uCalcEnum.um_ErrorString, "", 0, 0, 0, Transformation)
+        ErrorString = uCalcVBNET.uCalcStr(uCalcEnum.um_ErrorString, "", 0, 0, 0, Transformation)
         TransformExpr = ErrorString
         If ErrorString.StartsWith("FileName") Then
             Dim FilePath As String
@@ -27,16 +27,16 @@ Partial Public Class frmSearch
 
             TransformExpr = File.ReadAllText(FilePath)
 
-            uCalc(uCalcEnum.um_SetErrorString, TransformExpr, 0, 0, 0, Transformation)
+            uCalcVBNET.uCalc(uCalcEnum.um_SetErrorString, TransformExpr, 0, 0, 0, Transformation)
 
-            uCalc(uCalcEnum.um_Calculate, "EvalSpace: #", uCalc(uCalcEnum.um_EvalSpaceChar, "", 0, 0, 0, 0), 0, 0, Transformation)
-            ucRun("Code", Extract(TransformExpr, "# Search Criteria"), 0, Transformation)
-            uCalc(uCalcEnum.um_PopStream, "", 0, 0, 0, Transformation)
-            ucRun("Code", Remain(TransformExpr, "# Search Criteria"), 0, Transformation)
+            uCalcVBNET.uCalc(uCalcEnum.um_Calculate, "EvalSpace: #", uCalcVBNET.uCalc(uCalcEnum.um_EvalSpaceChar, "", 0, 0, 0, 0), 0, 0, Transformation)
+            uCalcVBNET.ucRun("Code", Extract(TransformExpr, "# Search Criteria"), 0, Transformation)
+            uCalcVBNET.uCalc(uCalcEnum.um_PopStream, "", 0, 0, 0, Transformation)
+            uCalcVBNET.ucRun("Code", Remain(TransformExpr, "# Search Criteria"), 0, Transformation)
         End If
 
-        uCalc(uCalcEnum.um_PushScriptCode, ucArgStr(Expr, 1), 0, 0, 0, Transformation)
-        ucReturnStr(Expr, uCalcStr(uCalcEnum.um_TransformScript, "", 0, 0, 0, Transformation))
+        uCalcVBNET.uCalc(uCalcEnum.um_PushScriptCode, ucArgStr(Expr, 1), 0, 0, 0, Transformation)
+        uCalcVBNET.ucReturnStr(Expr, uCalcVBNET.uCalcStr(uCalcEnum.um_TransformScript, "", 0, 0, 0, Transformation))
 
         If Highlight Then
 
@@ -51,9 +51,9 @@ Partial Public Class frmSearch
     End Sub
     Sub TransformationHandle(ByVal Expr As Integer)
         Dim TC As Integer
-        TC = uCalc(uCalcEnum.um_NewTransformation, "", 0, 0, 0, 0)
-        uCalc(uCalcEnum.um_SetErrorString, "FileName:" & ucArgStr(Expr, 1), 0, 0, 0, TC)
-        ucReturnLng(Expr, TC)
+        TC = uCalcVBNET.uCalc(uCalcEnum.um_NewTransformation, "", 0, 0, 0, 0)
+        uCalcVBNET.uCalc(uCalcEnum.um_SetErrorString, "FileName:" & ucArgStr(Expr, 1), 0, 0, 0, TC)
+        uCalcVBNET.ucReturnLng(Expr, TC)
     End Sub
     Public Sub DoSet(ByVal Expr As Integer)
         Dim BC As New Object
@@ -189,7 +189,7 @@ Partial Public Class frmSearch
                 tabAllFiles.SelectedIndex = Condition
 
         End Select
-        ucReturnStr(Expr, Value)
+        uCalcVBNET.ucReturnStr(Expr, Value)
     End Sub
     Function GetCodeBlock(ByRef LinesOfCode As String, ByRef Category As String) As String
         Dim ThisLine As String
@@ -429,7 +429,7 @@ Partial Public Class frmSearch
                         uCalcPath.Add(ShortPath)
                         Value = Remain(Value, ";")
                     Loop
-                    uCalc(uCalcEnum.um_Calculate, "Path: " & UnSubstitutedPath, 0, 0, 0, 0)
+                    uCalcVBNET.uCalc(uCalcEnum.um_Calculate, "Path: " & UnSubstitutedPath, 0, 0, 0, 0)
 
                 Case "uCalcPatterns"
                     mnu_uCalcPatterns.Checked = CBool(Value)

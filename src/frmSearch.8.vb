@@ -11,7 +11,7 @@ Imports System.IO.MemoryMappedFiles
 Partial Public Class frmSearch
 
     Dim tabPageLeaving As Boolean
-    Dim uCalcFMP As Integer
+    Friend uCalcFMP As Integer
     Dim IndentationLevel As Integer
 
     Private Sub SetLibCallbacks(ByVal t As Integer)
@@ -29,8 +29,8 @@ Partial Public Class frmSearch
 
         ' The active library is saved here, switched to t for the definitions below, and restored
         ' at the end, so these names land only in thread t.
-        e = uCalc(uCalcEvents.GetCurrentScript, "", 0, 0, 0, 0)
-        uCalc(uCalcEvents.ActivateLibrary, "", t, 0, 0, 0)
+        e = uCalcVBNET.uCalc(uCalcEvents.GetCurrentScript, "", 0, 0, 0, 0)
+        uCalcVBNET.uCalc(uCalcEvents.ActivateLibrary, "", t, 0, 0, 0)
 
         FileNameVariable = ucDefineVariable("SelectedFile As String")
         ucDefineConstant("AppName As String = """ + ProductNameAndVersion + """")
@@ -48,7 +48,7 @@ Partial Public Class frmSearch
 
         ucDefineFunction("Set(Item As String, ValueStr As String = """") As String = Set(Item, 0, ValueStr)")
         ucDefineFunction("Do(Item As String, ValueStr As String = """") As String = Set(Item, 0, ValueStr)")
-        uCalc(uCalcEvents.ActivateLibrary, "", e, 0, 0, 0)
+        uCalcVBNET.uCalc(uCalcEvents.ActivateLibrary, "", e, 0, 0, 0)
 
     End Sub
 
@@ -85,8 +85,8 @@ Partial Public Class frmSearch
                         ElseIf ScriptLanguages.ContainsKey(ScriptLanguageName) Then
                             ThreadHandle = ScriptLanguages(ScriptLanguageName)
                         Else
-                            ThreadHandle = uCalc(uCalcEvents.NewThread, "", 0, 0, 0, 0)
-                            ucRun("File", ScriptLanguageName + " /NoConsole", 0, ThreadHandle)
+                            ThreadHandle = uCalcVBNET.uCalc(uCalcEvents.NewThread, "", 0, 0, 0, 0)
+                            uCalcVBNET.ucRun("File", ScriptLanguageName + " /NoConsole", 0, ThreadHandle)
                             SetLibCallbacks(ThreadHandle)
                             ScriptLanguages.Add(ScriptLanguageName, ThreadHandle)
                         End If
@@ -98,7 +98,7 @@ Partial Public Class frmSearch
                     If QuickLoad Then FileTypes.Add(UCase(Command), FileTypesDetails)
 
                 Case "Setup"
-                    If Not QuickLoad Then ucRun("Code", vbCrLf + Command, 0, ThreadHandle)
+                    If Not QuickLoad Then uCalcVBNET.ucRun("Code", vbCrLf + Command, 0, ThreadHandle)
 
                 Case "Searchable Text"
                     If (Not QuickLoad) AndAlso Command.Length > 0 Then
@@ -178,7 +178,7 @@ Partial Public Class frmSearch
             splitFileAndSearch.Panel1Collapsed = True
 
             FindMode = FindModeEnum.Find
-            uCalc(uCalcEvents.GetFunction, "CheckForStop: #", d_CheckForStop, 0, 0, 0)
+            uCalcVBNET.uCalc(uCalcEvents.GetFunction, "CheckForStop: #", d_CheckForStop, 0, 0, 0)
 
             Dim FileTypesList As New System.IO.DirectoryInfo(System.AppDomain.CurrentDomain.BaseDirectory + "FileTypes")
             ' "*." matches only files with no extension.

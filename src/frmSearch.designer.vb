@@ -28,7 +28,7 @@ Partial Class frmSearch
         Me.mnuIncrementalSearch = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuCaseSensitive = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuWholeWord = New System.Windows.Forms.ToolStripMenuItem()
-        Me.mnu_solsaTixPatterns = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnu_uCalcPatterns = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator10 = New System.Windows.Forms.ToolStripSeparator()
         Me.mnuOptions = New System.Windows.Forms.ToolStripMenuItem()
         Me.btnReplaceAll = New System.Windows.Forms.ToolStripButton()
@@ -256,7 +256,7 @@ Partial Class frmSearch
         'btnFind
         '
         Me.btnFind.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        Me.btnFind.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuFind, Me.mnuReplace, Me.mnuFilter, Me.ToolStripSeparator1, Me.mnuHighlightResults, Me.mnuIncrementalSearch, Me.mnuCaseSensitive, Me.mnuWholeWord, Me.mnu_solsaTixPatterns, Me.ToolStripSeparator10, Me.mnuOptions})
+        Me.btnFind.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuFind, Me.mnuReplace, Me.mnuFilter, Me.ToolStripSeparator1, Me.mnuHighlightResults, Me.mnuIncrementalSearch, Me.mnuCaseSensitive, Me.mnuWholeWord, Me.mnu_uCalcPatterns, Me.ToolStripSeparator10, Me.mnuOptions})
         Me.btnFind.Image = CType(resources.GetObject("btnFind.Image"), System.Drawing.Image)
         Me.btnFind.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.btnFind.Name = "btnFind"
@@ -330,13 +330,13 @@ Partial Class frmSearch
         Me.mnuWholeWord.Text = "&Whole word"
         Me.mnuWholeWord.ToolTipText = resources.GetString("mnuWholeWord.ToolTipText")
         '
-        'mnu_solsaTixPatterns
+        'mnu_uCalcPatterns
         '
-        Me.mnu_solsaTixPatterns.CheckOnClick = True
-        Me.mnu_solsaTixPatterns.Name = "mnu_solsaTixPatterns"
-        Me.mnu_solsaTixPatterns.ShortcutKeys = CType((System.Windows.Forms.Keys.Alt Or System.Windows.Forms.Keys.U), System.Windows.Forms.Keys)
-        Me.mnu_solsaTixPatterns.Size = New System.Drawing.Size(210, 22)
-        Me.mnu_solsaTixPatterns.Text = "Use &solsaTix patterns"
+        Me.mnu_uCalcPatterns.CheckOnClick = True
+        Me.mnu_uCalcPatterns.Name = "mnu_uCalcPatterns"
+        Me.mnu_uCalcPatterns.ShortcutKeys = CType((System.Windows.Forms.Keys.Alt Or System.Windows.Forms.Keys.U), System.Windows.Forms.Keys)
+        Me.mnu_uCalcPatterns.Size = New System.Drawing.Size(210, 22)
+        Me.mnu_uCalcPatterns.Text = "Use &solsaTix patterns"
         '
         'ToolStripSeparator10
         '

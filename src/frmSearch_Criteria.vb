@@ -502,7 +502,7 @@ Partial Public Class frmSearch
 
     Private Function OpenSearchCriteria(ByVal FileName As String) As String
 
-        mnu_solsaTixPatterns.Checked = True
+        mnu_uCalcPatterns.Checked = True
 
         btnFind.HideDropDown()
 
@@ -596,7 +596,7 @@ Partial Public Class frmSearch
         If File.Exists(solsaTixFileName) Then _
         Return solsaTixFileName
 
-        For Each IncludePath As String In solsaTixPath
+        For Each IncludePath As String In uCalcPath
 
             If File.Exists(Path.Combine(IncludePath, solsaTixFileName)) Then _
             Return Path.Combine(IncludePath, solsaTixFileName)
@@ -622,11 +622,11 @@ Partial Public Class frmSearch
 
     Sub UnpackFile_uc(ByVal Expr As Integer)
 
-        Using pkg As Package = Package.Open(solsaTixVBNET.ucArgStr(Expr, 1))
+        Using pkg As Package = Package.Open(uCalcVBNET.ucArgStr(Expr, 1))
 
             ' Argument 1 is the package path and argument 2 the part URI relative to the package.
             ' The text comes back with LF line endings.
-            solsaTixVBNET.ucReturnStr(Expr, New StreamReader(pkg.GetPart(New Uri(solsaTixVBNET.ucArgStr(Expr, 2), UriKind.Relative)).GetStream()).ReadToEnd.Replace(vbCrLf, vbLf))
+            uCalcVBNET.ucReturnStr(Expr, New StreamReader(pkg.GetPart(New Uri(uCalcVBNET.ucArgStr(Expr, 2), UriKind.Relative)).GetStream()).ReadToEnd.Replace(vbCrLf, vbLf))
 
         End Using
 
@@ -637,7 +637,7 @@ Partial Public Class frmSearch
         ' FileText(<file name or mask>) returns the text of all matching files, or a "not found" message.
 #Enable Warning IDE1006 ' Naming Styles
 
-        Dim solsaTixFileName As String = CheckuCalcPath(solsaTixVBNET.ucArgStr(Expr, 1), True)
+        Dim solsaTixFileName As String = CheckuCalcPath(uCalcVBNET.ucArgStr(Expr, 1), True)
 
         Dim iCount As Integer
         Dim result As String = ""
@@ -673,7 +673,7 @@ Partial Public Class frmSearch
 
         If iCount < 1 Then result = "[File(s) not found: " & solsaTixFileName & "]"
 
-        solsaTixVBNET.ucReturnStr(Expr, result)
+        uCalcVBNET.ucReturnStr(Expr, result)
 
     End Sub
 
@@ -681,8 +681,8 @@ Partial Public Class frmSearch
     Sub Path_uc(ByVal Expr As Integer)
 #Enable Warning IDE1006 ' Naming Styles
 
-        Dim FunctionNumber As Integer = solsaTixVBNET.ucArgLng(Expr, 1)
-        Dim FileName As String = solsaTixVBNET.ucArgStr(Expr, 2)
+        Dim FunctionNumber As Integer = uCalcVBNET.ucArgLng(Expr, 1)
+        Dim FileName As String = uCalcVBNET.ucArgStr(Expr, 2)
         Dim Result As String = ""
 
         ' -1 and 0 ignore the file name. 6 appends a random name to it directly, so the name
@@ -700,7 +700,7 @@ Partial Public Class frmSearch
 
         End Select
 
-        solsaTixVBNET.ucReturnStr(Expr, Result)
+        uCalcVBNET.ucReturnStr(Expr, Result)
 
     End Sub
 
@@ -708,13 +708,13 @@ Partial Public Class frmSearch
 
         Dim inner As String = ""
 
-        Using pkg As Package = Package.Open(solsaTixVBNET.ucArgStr(Expr, 1))
+        Using pkg As Package = Package.Open(uCalcVBNET.ucArgStr(Expr, 1))
 
             For Each part As PackagePart In pkg.GetParts
 
                 ' The prefix is matched case-insensitively against the part URI, which starts with
                 ' "/". Each matching part is followed by two LFs.
-                If part.Uri.ToString.ToLower.StartsWith(solsaTixVBNET.ucArgStr(Expr, 2).ToLower) Then
+                If part.Uri.ToString.ToLower.StartsWith(uCalcVBNET.ucArgStr(Expr, 2).ToLower) Then
                     inner &= New StreamReader(pkg.GetPart(New Uri(part.Uri.ToString, UriKind.Relative)).GetStream()).ReadToEnd.Replace(vbCrLf, vbLf) & vbLf & vbLf
                 End If
 
@@ -722,7 +722,7 @@ Partial Public Class frmSearch
 
         End Using
 
-        solsaTixVBNET.ucReturnStr(Expr, inner)
+        uCalcVBNET.ucReturnStr(Expr, inner)
 
     End Sub
 

@@ -24,14 +24,14 @@ Partial Public Class frmSearch
 
             'Create an error free uCalc instance for our search
 
-            TabDetails.uCalcFileThread = uCalc(34, , , 28)
+            TabDetails.uCalcFileThread = uCalcVBNET.uCalc(34, , , 28)
 
             'This is temporary, only for searching file names
             'This will prevent the EY~~ from being needed.
             'Have to set this before reloading definitions.
             'Not for SendTo and INI
 
-            uCalc(1, "EvalSpace: #", CInt(uCalcFMP))
+            uCalcVBNET.uCalc(1, "EvalSpace: #", CInt(uCalcFMP))
 
             'Prepare catch-all and Word Toggle
             Dim WordToggle As String = "Token: [\x00-\xFF] ~~ ~~ # Character catch-all" & vbCrLf
@@ -57,9 +57,9 @@ Partial Public Class frmSearch
             End If
 
             'Add word toggle last so that syntax highlighting (if enabled) works.
-            ucRun("Code", WordToggle)
+            uCalcVBNET.ucRun("Code", WordToggle)
 
-            uCalc(1, "NewLine: LF")
+            uCalcVBNET.uCalc(1, "NewLine: LF")
 
             If Not mnu_uCalcPatterns.Checked AndAlso Not MultiSearch Then
                 ucDefine("IgnorePatterns")
@@ -93,9 +93,9 @@ Partial Public Class frmSearch
         End If
 
         'Clear the Find definition
-        uCalc(117)
+        uCalcVBNET.uCalc(117)
         'Define the Find uc definitions
-        ucRun("Code", PrepareForSaveSearch(2))
+        uCalcVBNET.ucRun("Code", PrepareForSaveSearch(2))
 
         'Determine the stopafter limit. First look at the global definition in position 1 of the table.
         With TabDetails.SearchData(0)
@@ -115,10 +115,10 @@ Partial Public Class frmSearch
 
                 'if uniquing, sorting, or inserting text (in this case inserting prefix & suffix text), 
                 'make sure to clear everything before applying
-                uCalc(120, , CInt(FilterFlags))
-                uCalc(120, .FilterSeparator, 4)
-                uCalc(120, .FilterStartText, 8)
-                uCalc(120, .FilterEndText, 16)
+                uCalcVBNET.uCalc(120, , CInt(FilterFlags))
+                uCalcVBNET.uCalc(120, .FilterSeparator, 4)
+                uCalcVBNET.uCalc(120, .FilterStartText, 8)
+                uCalcVBNET.uCalc(120, .FilterEndText, 16)
             End If
 
             'Now, if the global stopafter definition is set to all, we can optimize this.
@@ -131,7 +131,7 @@ Partial Public Class frmSearch
                 End If
             End If
 
-            uCalc(1, "StopAfter: " & PatternSearch)
+            uCalcVBNET.uCalc(1, "StopAfter: " & PatternSearch)
         End With
 
         ' Row 0 holds the global settings and is not counted. The criteria are empty when no row
@@ -156,12 +156,12 @@ Partial Public Class frmSearch
 
         ' CInt(True) is -1 in VB, so the last argument is -1 when searching the current tab (index
         ' 0) and 0 otherwise.
-        uCalc(ucFindChoice, TabDetails.rtbCurrentText.Text, Start, Limit, CInt(cmbSearchIn.SelectedIndex = 0))
+        uCalcVBNET.uCalc(ucFindChoice, TabDetails.rtbCurrentText.Text, Start, Limit, CInt(cmbSearchIn.SelectedIndex = 0))
 
         If ucFindChoice = 118 OrElse ucFindChoice = 119 Then
             'this function does its own highlighting
             TabDetails.rtbCurrentText.Clear()
-            TabDetails.rtbCurrentText.Text = uCalcStr(116, , ucFindChoice)
+            TabDetails.rtbCurrentText.Text = uCalcVBNET.uCalcStr(116, , ucFindChoice)
         Else
 
             ' Assigning an empty string first makes the box reload the same text, so earlier
@@ -173,7 +173,7 @@ Partial Public Class frmSearch
         End If
 
         TabDetails.IsHighlighted = False
-        TabDetails.OccurenceCount = uCalc(113)
+        TabDetails.OccurenceCount = uCalcVBNET.uCalc(113)
 
         ' Replacing the text moves the caret, so the saved selection is restored here.
         TabDetails.rtbCurrentText.SelectionStart = SelectionStart_Backup
@@ -182,14 +182,14 @@ Partial Public Class frmSearch
         'Update the search data
         TabDetails.SearchData(0).Matches = TabDetails.OccurenceCount
         TabDetails.SearchData(0).AllMatches = TabDetails.OccurenceCount
-        TabDetails.SearchData(0).SkippedOver = uCalc(113, , , 1)
+        TabDetails.SearchData(0).SkippedOver = uCalcVBNET.uCalc(113, , , 1)
         TabDetails.SearchData(TabDetails.SearchData.Count - 1).txtMatchesFound.Text = "Total: " & TabDetails.OccurenceCount
 
         For PatternSearch = 1 To TabDetails.SearchData.Count - 1
-            TabDetails.SearchData(PatternSearch).Matches = uCalc(113, , PatternSearch)
+            TabDetails.SearchData(PatternSearch).Matches = uCalcVBNET.uCalc(113, , PatternSearch)
             TabDetails.SearchData(PatternSearch).AllMatches = TabDetails.OccurenceCount
-            TabDetails.SearchData(PatternSearch).txtMatchesFound.Text = CStr(uCalc(113, , PatternSearch))
-            TabDetails.SearchData(PatternSearch).SkippedOver = uCalc(113, , PatternSearch, 1)
+            TabDetails.SearchData(PatternSearch).txtMatchesFound.Text = CStr(uCalcVBNET.uCalc(113, , PatternSearch))
+            TabDetails.SearchData(PatternSearch).SkippedOver = uCalcVBNET.uCalc(113, , PatternSearch, 1)
             If TabDetails.SearchData(PatternSearch).SkipOver Then
                 TabDetails.SearchData(PatternSearch).txtMatchesFound.Text = "(" & TabDetails.SearchData(PatternSearch).SkippedOver & ")"
             End If
@@ -261,13 +261,13 @@ Partial Public Class frmSearch
 
         FileSearchResultDataPtr.nth = Index
         FileSearchResultDataPtr.FoundFile = FileName
-        ' The result of uCalc(114) is treated as 1-based, and RichTextBox indexes are 0-based. For
+        ' The result of uCalcVBNET.uCalc(114) is treated as 1-based, and RichTextBox indexes are 0-based. For
         ' example, 1 becomes 0.
-        FoundStartPos = uCalc(114, , Index) - 1
-        NewMatch.Length = uCalc(115, , Index)
+        FoundStartPos = uCalcVBNET.uCalc(114, , Index) - 1
+        NewMatch.Length = uCalcVBNET.uCalc(115, , Index)
         NewMatch.TabIndex = tabAllFiles.SelectedIndex
 
-        With TabDetails.SearchData(uCalc(112, , Index))
+        With TabDetails.SearchData(uCalcVBNET.uCalc(112, , Index))
             NewMatch.Highlight = .Highlight
             NewMatch.ForeColor = .ForeColor
             NewMatch.BackColor = .BackColor
@@ -354,7 +354,7 @@ Partial Public Class frmSearch
 
         ' ResultLineNumber counts results lines from 1, hence the - 1 for
         ' GetFirstCharIndexFromLine. The final + 1 makes Start a 1-based position, the same as
-        ' Position + uCalc(114) in SearchFile.
+        ' Position + uCalcVBNET.uCalc(114) in SearchFile.
         NewMatch.Start = Distance + SearchResultsTabDetails.rtbCurrentText.GetFirstCharIndexFromLine(FileSearchResultDataPtr.ResultLineNumber - 1) + 1
 
         ' The count is incremented first, so HighlightIndividual receives a 1-based match number.
@@ -451,8 +451,8 @@ Partial Public Class frmSearch
 
         'Searching by Name only
         If SearchByName Then
-            uCalc(FileSearchType, FileName)
-            PatternSearch = uCalc(113)
+            uCalcVBNET.uCalc(FileSearchType, FileName)
+            PatternSearch = uCalcVBNET.uCalc(113)
             ' Got a hit
             If PatternSearch > 0 Then
                 If FileSearchType = 118 Then
@@ -460,7 +460,7 @@ Partial Public Class frmSearch
                         TotalMatches += 1
                         ' Filter output is the extracted text joined by FilterSeparator. No line
                         ' entries are recorded for it.
-                        SearchResultsTabDetails.rtbCurrentText.AppendText(Mid(FileName, uCalc(114, , MatchIndex), uCalc(115, , MatchIndex)) & TabDetails.SearchData(0).FilterSeparator)
+                        SearchResultsTabDetails.rtbCurrentText.AppendText(Mid(FileName, uCalcVBNET.uCalc(114, , MatchIndex), uCalcVBNET.uCalc(115, , MatchIndex)) & TabDetails.SearchData(0).FilterSeparator)
                     Next
                 Else
                     FileSearchResultDataPtr = New FileSearchResultDataClass()
@@ -480,11 +480,11 @@ Partial Public Class frmSearch
 
                     For MatchIndex = 1 To PatternSearch
                         Dim NewMatch As New MatchesCacheClass
-                        NewMatch.Start = Position + uCalc(114, , MatchIndex)
-                        NewMatch.Length = uCalc(115, , MatchIndex)
+                        NewMatch.Start = Position + uCalcVBNET.uCalc(114, , MatchIndex)
+                        NewMatch.Length = uCalcVBNET.uCalc(115, , MatchIndex)
                         NewMatch.TabIndex = tabAllFiles.SelectedIndex
 
-                        With TabDetails.SearchData(uCalc(112, , MatchIndex))
+                        With TabDetails.SearchData(uCalcVBNET.uCalc(112, , MatchIndex))
                             NewMatch.Highlight = .Highlight
                             NewMatch.ForeColor = .ForeColor
                             NewMatch.BackColor = .BackColor
@@ -520,8 +520,8 @@ Partial Public Class frmSearch
                     ' A handle of 0 means this type has no expression, and the raw file is read
                     ' below instead.
                     If ufmpLoc <> 0 Then
-                        ucSetVariableValueStr(FileNameVariable, FileName)
-                        FileContentNow = ucEvaluateStr(ufmpLoc)
+                        uCalcVBNET.ucSetVariableValueStr(FileNameVariable, FileName)
+                        FileContentNow = uCalcVBNET.ucEvaluateStr(ufmpLoc)
                     End If
                 End With
 
@@ -533,13 +533,13 @@ Partial Public Class frmSearch
             End If
 
 
-            uCalc(FileSearchType, FileContentNow)
-            ContentMatches = uCalc(113)
+            uCalcVBNET.uCalc(FileSearchType, FileContentNow)
+            ContentMatches = uCalcVBNET.uCalc(113)
 
             ' Got a hit
             If ContentMatches > 0 Then
                 If FileSearchType = 118 Then
-                    FileContentNow = uCalcStr(116)
+                    FileContentNow = uCalcVBNET.uCalcStr(116)
                 End If
                 'so when we skip over a file we do not have to read the memory buffer in again
                 TabDetails.rtbCurrentText.Text = FileContentNow.Replace(vbVerticalTab, " ").Replace(vbFormFeed, " ")
@@ -549,7 +549,7 @@ Partial Public Class frmSearch
                 For MatchIndex = 1 To ContentMatches
                     If FileSearchType = 118 Then
                         TotalMatches += 1
-                        SearchResultsTabDetails.rtbCurrentText.AppendText(Mid(FileContentNow, uCalc(114, , MatchIndex), uCalc(115, , MatchIndex)) & TabDetails.SearchData(0).FilterSeparator)
+                        SearchResultsTabDetails.rtbCurrentText.AppendText(Mid(FileContentNow, uCalcVBNET.uCalc(114, , MatchIndex), uCalcVBNET.uCalc(115, , MatchIndex)) & TabDetails.SearchData(0).FilterSeparator)
                     Else
                         ' PatternSearch is greater than 0 only after a name hit, in which case the
                         ' file name is already on its own line and is not repeated.
