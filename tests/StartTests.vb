@@ -1,5 +1,6 @@
 Imports galraLix
 
+<Order(0)>
 Public Class StartTests
     <Test>
     Public Sub ProgramStartsBehindTheLicencePromptWithOneEmptyTab()
