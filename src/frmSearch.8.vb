@@ -221,6 +221,10 @@ Partial Public Class frmSearch
             btnFilter.Visible = False
             btnTransform.Visible = False
 
+            ' Mono sizes the panel to one row of strips and gives a ToolStripTextBox no preferred
+            ' width, so the panel is held to two rows and the nth box to its width.
+            Me.ToolStripContainer1.TopToolStripPanel.MinimumSize = New Drawing.Size(0, 50)
+            txtFind_nth.TextBox.MinimumSize = New Drawing.Size(70, 0)
             toolstripNavigate.Parent = Me.ToolStripContainer1.TopToolStripPanel
             toolstripNavigate.Location = New Drawing.Point(3, 25)
             toolstripFind.Location = New Drawing.Point(3, 0)
