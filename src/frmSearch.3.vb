@@ -74,13 +74,13 @@ Partial Public Class frmSearch
                         If (TabDetailsSelected Is TabDetails AndAlso MatchList(i).Start < CaretPos + Direction) OrElse MatchList(i).TabIndex < tabAllFiles.SelectedIndex Then Exit For
                     Next
                 Else
-                    ' Stops at the first match that starts after the caret in this tab, or at any
-                    ' match in a later tab. With the caret at 10, Start must be 12 or more. If
+                    ' Stops at the first match that starts at or after the caret in this tab, or at
+                    ' any match in a later tab. With the caret at 10, Start must be 11 or more. If
                     ' nothing qualifies, i ends at TotalMatches + 1, and the wrap/clamp step below
                     ' resolves it.
                     For i = 1 To TotalMatches
                         'Return a positionStart that's greater than Curpos in the same file, or a positionStart that is in a following file
-                        If (TabDetailsSelected Is TabDetails AndAlso MatchList(i).Start > CaretPos + Direction) OrElse MatchList(i).TabIndex > tabAllFiles.SelectedIndex Then Exit For
+                        If (TabDetailsSelected Is TabDetails AndAlso MatchList(i).Start >= CaretPos + Direction) OrElse MatchList(i).TabIndex > tabAllFiles.SelectedIndex Then Exit For
                     Next
                 End If
                 TabDetails.nth = i

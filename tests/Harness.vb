@@ -53,6 +53,11 @@ Public Class Harness
 
     ''' <summary>Calls a member the window keeps private, as its own handlers do.</summary>
     Friend Shared Function CallPrivate(ByVal Name As String, ParamArray Args() As Object) As Object
-        Return UI(Function() GetType(frmSearch).InvokeMember(Name, BindingFlags.InvokeMethod Or BindingFlags.GetProperty Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance, Nothing, Window, Args))
+        Return CallOn(Window, Name, Args)
+    End Function
+
+    ''' <summary>Calls a private handler of another object of the program (an editor's box, a dialog).</summary>
+    Friend Shared Function CallOn(ByVal Target As Object, ByVal Name As String, ParamArray Args() As Object) As Object
+        Return UI(Function() Target.GetType().InvokeMember(Name, BindingFlags.InvokeMethod Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance, Nothing, Target, Args))
     End Function
 End Class

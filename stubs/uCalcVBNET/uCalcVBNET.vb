@@ -139,11 +139,8 @@ Namespace uCalcVBNET
                     Search(th, TextArg, MiscArg1, MiscArg2, MiscArg3, ucCommand, Threads.IndexOf(th))
                     Return th.Matches.Count
                 Case 111
-                    Dim m As New Found With {.Start = MiscArg1 - 1, .Length = MiscArg2, .Criterion = MiscArg3}
-                    Dim i As Integer = th.Matches.FindIndex(Function(x) x.Start > m.Start)
-                    If i < 0 Then i = th.Matches.Count
-                    th.Matches.Insert(i, m)
-                    Return i + 1
+                    th.Matches.Add(New Found With {.Start = MiscArg1 - 1, .Length = MiscArg2, .Criterion = MiscArg3})
+                    Return th.Matches.Count
                 Case 112, 114, 115
                     If MiscArg1 < 1 OrElse MiscArg1 > th.Matches.Count Then Return 0
                     With th.Matches(MiscArg1 - 1)
