@@ -26,7 +26,7 @@ Partial Public Class frmSearch
 
         IsPerformingSearch = True
 
-        If cmbSearchIn.SelectedIndex = 2 OrElse TabDetails.MustPerformFullSearch Then
+        If TabDetails.MustPerformFullSearch Then
             MyStopWatch = Stopwatch.StartNew
             DisplayStatus(True)
         End If
