@@ -438,13 +438,19 @@ Partial Public Class frmSearch
     Private Sub btnFind_DropDownItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles btnFind.DropDownItemClicked
         TabDetails.MustReloadDefinitions = True
 
-        If sender Is mnuHighlightResults Then
-            If mnuHighlightResults.Checked Then
+        ' ItemClicked comes before CheckOnClick toggles the item, so Checked still holds the state
+        ' being left.
+        If e.ClickedItem Is mnuHighlightResults Then
+            If Not mnuHighlightResults.Checked Then
                 HighlightResultsIfNecessary()
             Else
-                ' Setting Text to itself reloads the box as plain text, which drops the highlight
-                ' formatting.
-                If TabDetails.IsHighlighted Then TabDetails.rtbCurrentText.Text = TabDetails.rtbCurrentText.Text
+                ' Reloading the text through an empty string makes it plain text, which drops the
+                ' highlight formatting (Mono ignores setting Text to itself).
+                If TabDetails.IsHighlighted Then
+                    Dim S As String = TabDetails.rtbCurrentText.Text
+                    TabDetails.rtbCurrentText.Text = ""
+                    TabDetails.rtbCurrentText.Text = S
+                End If
                 TabDetails.IsHighlighted = False
             End If
         End If
