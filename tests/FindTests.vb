@@ -4,7 +4,7 @@ Imports galraLix
 Public Class FindTests
     Private ReadOnly W As frmSearch = Harness.Window
 
-    ''' <summary>A new tab holding Text, with the criteria closed, single search in Find mode and no option checked.</summary>
+    ''' <summary>The only tab, new, holding Text, with the criteria closed, single search in Find mode and no option checked.</summary>
     Friend Shared Sub NewTab(ByVal Text As String)
         Harness.CallPrivate("lblCloseCriteria_Click", Harness.Window.lblCloseCriteria, EventArgs.Empty)
         Harness.CallPrivate("mnuFind_Click", Harness.Window.mnuFind, EventArgs.Empty)
@@ -15,6 +15,7 @@ Public Class FindTests
                        Harness.Window.mnuCaseSensitive.Checked = False
                    End Sub)
         Harness.CallPrivate("lblCreateNewTab_Click", Nothing, EventArgs.Empty)
+        Harness.CallPrivate("ToolStripMenuCloseOther_Click", Nothing, EventArgs.Empty)
         Harness.UI(Sub()
                        Harness.Window.TabDetails.rtbCurrentText.Text = Text
                        Harness.Window.TabDetails.rtbCurrentText.Select(0, 0)

@@ -1,0 +1,84 @@
+Imports System.Drawing
+Imports System.Threading
+Imports galraLix
+
+''' <summary>The window's other jobs: highlighting, search as you type, replace one, where to search, tabs and the status bar.</summary>
+Public Class WindowJobTests
+    Private ReadOnly W As frmSearch = Harness.Window
+
+    Private Function Found() As String
+        Return Harness.UI(Function() W.lblTotalFound.Text)
+    End Function
+
+    <Test>
+    Public Sub HighlightColoursMatchesAndTheToggleClearsThem()
+        FindTests.NewTab("x y x.")
+        Harness.UI(Sub() W.TabDetails.SearchData(1).ForeColor = Color.Red)
+        FindTests.FindText("x")
+        Dim ColourAt As Func(Of Integer, String) = Function(i) Harness.UI(Function()
+                                                                             W.TabDetails.rtbCurrentText.Select(i, 1)
+                                                                             Return W.TabDetails.rtbCurrentText.SelectionColor.Name
+                                                                         End Function)
+        Assert.That({ColourAt(0), ColourAt(2), ColourAt(4)}, [Is].EqualTo({"Red", "WindowText", "Red"}))
+        Harness.UI(Sub() W.mnuHighlightResults.PerformClick())
+        Assert.That(ColourAt(4), [Is].EqualTo("WindowText"))
+        Harness.UI(Sub() W.mnuHighlightResults.PerformClick())
+    End Sub
+
+    <Test>
+    Public Sub SearchAsYouTypeRunsWhenTypingPauses()
+        FindTests.NewTab("abc abd abe")
+        Harness.UI(Sub()
+                       W.mnuIncrementalSearch.Checked = True
+                       W.cmbFind.Text = "ab"
+                   End Sub)
+        Thread.Sleep(600)
+        Assert.That(Found, [Is].EqualTo(" of 3"))
+        Harness.UI(Sub() W.cmbFind.Text = "abd")
+        Thread.Sleep(600)
+        Assert.That(Found, [Is].EqualTo(" of 1"))
+        Harness.UI(Sub() W.mnuIncrementalSearch.Checked = False)
+    End Sub
+
+    <Test>
+    Public Sub ReplaceModeFindReplacesTheSelectedMatchAndGoesToTheNext()
+        FindTests.NewTab("cat cat")
+        Harness.CallPrivate("mnuFind_Click", W.mnuReplace, EventArgs.Empty)
+        FindTests.FindText("cat", "dog")
+        FindTests.FindText("cat", "dog")
+        Harness.UI(Sub()
+                       Assert.That(W.TabDetails.rtbCurrentText.Text, [Is].EqualTo("dog cat"))
+                       Assert.That(W.TabDetails.rtbCurrentText.SelectionStart, [Is].EqualTo(4))
+                       Assert.That(W.TabDetails.rtbCurrentText.SelectedText, [Is].EqualTo("cat"))
+                   End Sub)
+    End Sub
+
+    <Test>
+    Public Sub AllOpenFilesSearchesEveryTabAndNextMovesAcrossThem()
+        FindTests.NewTab("q one")
+        Dim First As Integer = Harness.UI(Function() W.tabAllFiles.SelectedIndex)
+        Harness.CallPrivate("lblCreateNewTab_Click", Nothing, EventArgs.Empty)
+        Harness.UI(Sub() W.TabDetails.rtbCurrentText.Text = "q two q")
+        Harness.UI(Sub()
+                       W.tabAllFiles.SelectedIndex = First
+                       W.cmbSearchIn.SelectedIndex = 2
+                   End Sub)
+        FindTests.FindText("q")
+        Assert.That(Found, [Is].EqualTo(" of 3"))
+        Harness.UI(Sub() W.btnFindLast.PerformClick())
+        Assert.That(Harness.UI(Function() W.tabAllFiles.SelectedIndex), [Is].EqualTo(First + 1))
+        Harness.UI(Sub() W.cmbSearchIn.SelectedIndex = 1)
+    End Sub
+
+    <Test>
+    Public Sub HighlightedTextSearchesOnlyInsideThePreviousMatches()
+        FindTests.NewTab("(a b) a b (b)")
+        Harness.UI(Sub() W.mnu_uCalcPatterns.Checked = True)
+        FindTests.FindText("({x})")
+        Assert.That(Found, [Is].EqualTo(" of 2"))
+        Harness.UI(Sub() W.cmbSearchIn.SelectedIndex = 0)
+        FindTests.FindText("b")
+        Assert.That(Found, [Is].EqualTo(" of 2"))
+        Harness.UI(Sub() W.cmbSearchIn.SelectedIndex = 1)
+    End Sub
+End Class
