@@ -250,13 +250,14 @@ Partial Public Class frmSearch
 
     Private Sub CloseTab(Index As Integer)
         lblTabHoverX.Visible = False
+        ' At least one tab always remains; closing the last one opens an empty tab. It opens
+        ' first, because Mono fails when focus leaves a tab control that has no tab.
+        If tabAllFiles.TabCount = 1 Then
+            CreateNewTab()
+        End If
         tabAllFiles.DeselectTab(Index)
         tabAllFiles.TabPages.RemoveAt(Index)
 
-        ' At least one tab always remains; closing the last one opens an empty tab.
-        If tabAllFiles.TabCount = 0 Then
-            CreateNewTab()
-        End If
         lblCreateNewTab.Left = tabAllFiles.GetTabRect(tabAllFiles.TabCount - 1).Right + 3
         lblTabCurrentX.Left = tabAllFiles.GetTabRect(tabAllFiles.SelectedIndex).Right - lblTabCurrentX.Width - 3
         ' The same index stays selected, or the new last tab if the closed one was last.
@@ -403,6 +404,8 @@ Partial Public Class frmSearch
             ' selects from index 4.
             rtb.SelectionStart = Math.Min(rtb.TextLength - 1, _
                     Math.Max(0, CInt(txtPos.Text) - 1))
+        Else
+            rtb.SelectionStart = rtb.GetFirstCharIndexFromLine(row) + col
         End If
         rtb.SelectionLength = CInt(txtSelectionLength.Text)
         rtb.Focus()
