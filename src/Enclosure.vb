@@ -192,6 +192,19 @@ Public Class SearchDataDetails
     Friend lblColor As New Label With {.Text = "Color", .Height = 20, .Width = 36, .Margin = New Padding(3, 3, 3, 3), .TextAlign = ContentAlignment.MiddleCenter}
     Friend lblIncludeExclude As New Label With {.TabStop = False, .Width = 25}
     Friend lblClose As New Label With {.Text = "x", .Width = 16, .Height = 16}
+
+    ''' <summary>
+    ''' The "C. Files" criteria: last written between the start and end dates (whole days), size
+    ''' within the bounds, and any of the attributes. A file with no attribute but Normal counts as
+    ''' Archive.
+    ''' </summary>
+    Friend Function Match(ByVal FileName As String) As Boolean
+        Dim Info As New IO.FileInfo(FileName)
+        Dim FileAttributes As Integer = Info.Attributes
+        If Info.Attributes = IO.FileAttributes.Normal Then FileAttributes = FileAttribute.Archive
+        Return Info.LastWriteTime.Date >= DateStart.Date AndAlso Info.LastWriteTime.Date <= DateEnd.Date AndAlso _
+            Info.Length >= MinFileSize AndAlso Info.Length <= MaxFileSize AndAlso (FileAttributes And Attributes) <> 0
+    End Function
 End Class
 
 ''' <summary>

@@ -619,7 +619,7 @@ Partial Public Class frmSearch
                 ' there. FileFilter.Contains further down enumerates the folder again on every
                 ' call.
                 FileFilter = From file In DirInfoPtr.EnumerateFiles(PatternSearch.Trim, SearchOptionDef) _
-                             Where TabDetails.SearchData(0).Match(file.Name) _
+                             Where TabDetails.SearchData(0).Match(file.FullName) _
                              Select file.FullName
 
                 If Node.Checked Then
