@@ -622,7 +622,7 @@ Partial Public Class frmSearch
 
     Sub UnpackFile_uc(ByVal Expr As Integer)
 
-        Using pkg As Package = Package.Open(uCalcVBNET.ucArgStr(Expr, 1))
+        Using pkg As Package = Package.Open(uCalcVBNET.ucArgStr(Expr, 1), FileMode.Open, FileAccess.Read)
 
             ' Argument 1 is the package path and argument 2 the part URI relative to the package.
             ' The text comes back with LF line endings.
@@ -708,7 +708,7 @@ Partial Public Class frmSearch
 
         Dim inner As String = ""
 
-        Using pkg As Package = Package.Open(uCalcVBNET.ucArgStr(Expr, 1))
+        Using pkg As Package = Package.Open(uCalcVBNET.ucArgStr(Expr, 1), FileMode.Open, FileAccess.Read)
 
             For Each part As PackagePart In pkg.GetParts
 
