@@ -664,11 +664,11 @@ Namespace uCalcVBNET
 
         ''' <summary>
         ''' Find (110), replace (118) or filter (119) Text from position First (1-based) to Last
-        ''' (-1: the end). Inside <> 0 keeps the search within the thread's previous matches.
+        ''' (-1 or 0: the end). Inside <> 0 keeps the search within the thread's previous matches.
         ''' </summary>
         Private Sub Search(ByVal th As Instance, ByVal Text As String, ByVal First As Integer, ByVal Last As Integer, ByVal Inside As Integer, ByVal Kind As Integer, ByVal Handle As Integer)
             Dim Lo As Integer = Math.Min(Math.Max(0, First - 1), Text.Length)
-            Dim Hi As Integer = If(Last < 0 OrElse Last > Text.Length, Text.Length, Math.Max(Lo, Last))
+            Dim Hi As Integer = If(Last <= 0 OrElse Last > Text.Length, Text.Length, Math.Max(Lo, Last))
             Dim Regions As New List(Of Found)
             If Inside <> 0 AndAlso th.Matches.Count > 0 Then
                 For Each m As Found In th.Matches
