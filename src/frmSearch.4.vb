@@ -108,8 +108,9 @@ Partial Public Class frmSearch
                 With TabDetails.SearchData(0)
 
                     For Each DirNode As TreeNode In trvFileList.Nodes
-                        ' Include and exclude masks are ";"-separated lists.
-                        SearchFilesInPCNode(DirNode, Split(.IncludeFiles, ";"), Split(.ExcludeFiles, ";"))
+                        ' Include and exclude masks are ";"-separated lists. An empty exclude mask
+                        ' excludes nothing (Mono rejects an empty search pattern).
+                        SearchFilesInPCNode(DirNode, Split(.IncludeFiles, ";"), .ExcludeFiles.Split({";"c}, StringSplitOptions.RemoveEmptyEntries))
                         If StopNow Then
                             Exit For
                         End If
@@ -696,7 +697,7 @@ Partial Public Class frmSearch
             'Delete From Project
 
             If Not trvFileList.SelectedNode.Parent Is Nothing AndAlso trvFileList.SelectedNode.Parent.Name = "RecentFiles" Then
-                trvFileList.Nodes.Remove(trvFileList.SelectedNode)
+                trvFileList.SelectedNode.Remove()
 
             End If
             If trvFileList.SelectedNode.Name = "RecentFiles" Then

@@ -643,10 +643,10 @@ Partial Public Class frmSearch
         Dim result As String = ""
 
         Dim fileName As String = ""
-        ' The name is split at the last backslash only. For example, "C:\logs\*.txt" gives
+        ' The name is split at the last backslash or slash. For example, "C:\logs\*.txt" gives
         ' "C:\logs\" and "*.txt". A bare name searches the current folder, and a trailing
-        ' backslash takes every file.
-        Dim ifileNameLength As Integer = solsaTixFileName.LastIndexOf("\") + 1
+        ' separator takes every file.
+        Dim ifileNameLength As Integer = solsaTixFileName.LastIndexOfAny({"\"c, "/"c}) + 1
         Dim DirName As String = Microsoft.VisualBasic.Left(solsaTixFileName, ifileNameLength)
         fileName = Mid(solsaTixFileName, ifileNameLength + 1)
 
