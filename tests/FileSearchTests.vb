@@ -56,6 +56,12 @@ Public Class FileSearchTests
         Harness.UI(Sub() W.trvFileList.SelectedNode = Recent)
         Harness.CallPrivate("trvFileList_KeyDown", W.trvFileList, New KeyEventArgs(Keys.Delete))
         Assert.That(Harness.UI(Function() W.trvFileList.Nodes("RecentFiles").Nodes.ContainsKey(Path.Combine(Folder, "a.txt"))), [Is].False)
+        Dim Log As TreeNode = Node(Path.Combine(Folder, "c.log"))
+        Harness.CallPrivate("trvFileList_NodeMouseClick", W.trvFileList, New TreeNodeMouseClickEventArgs(Log, MouseButtons.Right, 1, 0, 0))
+        Assert.That(Harness.UI(Function() CType(W.Property_Grid.SelectedObject, FileInfo).Length), [Is].EqualTo(13))
+        Harness.UI(Sub() W.trvFileList.SelectedNode = Node("UpOneLevel"))
+        Harness.CallPrivate("trvFileList_KeyDown", W.trvFileList, New KeyEventArgs(Keys.Enter))
+        Assert.That(Harness.UI(Function() W.txtPath.Text), [Is].EqualTo(Path.GetTempPath.TrimEnd("/"c)))
     End Sub
 
     <Test>
