@@ -267,6 +267,7 @@ Partial Public Class frmSearch
         SetupLines.Add("uCalcPath: " & GeneralSettings.uCalcPath)
         SetupLines.Add("TransformPath: " & GeneralSettings.TransformDialogStartingDirectory)
         SetupLines.Add("BackupFileName: " & GeneralSettings.BackupFileNameFormula)
+        SetupLines.Add("StatsFileName: " & GeneralSettings.StatsFileNameFormula)
         SetupLines.Add("BatchParameters: " & GeneralSettings.BatchParameters)
         SetupLines.Add("IPCMemorySize: " & GeneralSettings.IPC_MemorySize)
         SetupLines.Add("PreserveSession: " & GeneralSettings.PreserveSession)
@@ -329,6 +330,9 @@ Partial Public Class frmSearch
 
                 Case "BackupFileName"
                     GeneralSettings.BackupFileNameFormula = Value
+
+                Case "StatsFileName"
+                    GeneralSettings.StatsFileNameFormula = Value
 
                 Case "BatchParameters"
                     GeneralSettings.BatchParameters = Value
