@@ -56,8 +56,44 @@ Public Class Harness
         Return CallOn(Window, Name, Args)
     End Function
 
+    ''' <summary>
+    ''' Runs Work on the window's thread and answers the modal dialog it opens (a message box, an
+    ''' input box) as a user would, with Answer.
+    ''' </summary>
+    Friend Shared Sub AnswerDialog(ByVal Work As Action, ByVal Answer As Action(Of Form))
+        Dim Known As List(Of Form) = UI(Function() Application.OpenForms.Cast(Of Form).ToList)
+        Dim Pending As IAsyncResult = Window.BeginInvoke(Work)
+        Dim Answered As Boolean
+        Dim Deadline As Date = Now.AddSeconds(30)
+        Do Until Pending.IsCompleted OrElse Now > Deadline
+            Dim Dialog As Form = Nothing
+            Try
+                Dialog = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) Not Known.Contains(f) AndAlso f.Visible)
+            Catch ex As InvalidOperationException
+            End Try
+            If Dialog IsNot Nothing AndAlso Not Answered Then
+                Answered = True
+                Dialog.BeginInvoke(New Action(Sub() Answer(Dialog)))
+            End If
+            Thread.Sleep(50)
+        Loop
+        Window.EndInvoke(Pending)
+        Assert.That(Answered, [Is].True, "no dialog opened")
+    End Sub
+
+    ''' <summary>Types Text into the dialog's text box, if it has one, and clicks the button whose caption holds Caption.</summary>
+    Friend Shared Sub Reply(ByVal Dialog As Control, ByVal Caption As String, Optional ByVal Text As String = Nothing)
+        For Each c As Control In Dialog.Controls
+            If TypeOf c Is TextBox AndAlso Text IsNot Nothing Then c.Text = Text
+            Reply(c, Caption, Text)
+        Next
+        For Each c As Control In Dialog.Controls
+            If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = Caption Then DirectCast(c, Button).PerformClick()
+        Next
+    End Sub
+
     ''' <summary>Calls a private handler of another object of the program (an editor's box, a dialog).</summary>
     Friend Shared Function CallOn(ByVal Target As Object, ByVal Name As String, ParamArray Args() As Object) As Object
-        Return UI(Function() Target.GetType().InvokeMember(Name, BindingFlags.InvokeMethod Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance, Nothing, Target, Args))
+        Return UI(Function() Target.GetType().InvokeMember(Name, BindingFlags.InvokeMethod Or BindingFlags.GetProperty Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance, Nothing, Target, Args))
     End Function
 End Class
