@@ -241,7 +241,7 @@ Namespace uCalcVBNET
                 ElseIf Regex.IsMatch(s, "^\w+$") Then
                     Define(th, s, "")
                 Else
-                    Evaluate(th, s, Nothing)
+                    EvaluateText(th, s)
                 End If
             Next
         End Sub
@@ -382,12 +382,12 @@ Namespace uCalcVBNET
 
         Public Function ucEvaluateStr(ByVal Item As Integer) As String
             With Parsed(Item - 1)
-                Return CStr(Evaluate(Threads(.Key), .Value, Nothing))
+                Return EvaluateText(Threads(.Key), .Value)
             End With
         End Function
 
         Public Function ucEvalStr(ByVal Expression As String, Optional ByVal Other As Integer = 0, Optional ByVal t As Integer = 0) As String
-            Return CStr(Evaluate(Thread(t), Expression, Nothing))
+            Return EvaluateText(Thread(t), Expression)
         End Function
 
         Public Function ucArgStr(ByVal Expr As Integer, ByVal Index As Integer) As String
@@ -417,6 +417,16 @@ Namespace uCalcVBNET
                 th = If(th.EvalSpace > 0 AndAlso th.EvalSpace < Threads.Count, Threads(th.EvalSpace), Nothing)
             Loop
             Return Nothing
+        End Function
+
+        ''' <summary>An empty expression gives ""; one that can't be read gives its error text, as an engine answers.</summary>
+        Private Function EvaluateText(ByVal th As Instance, ByVal Text As String) As String
+            If Text.Trim = "" Then Return ""
+            Try
+                Return CStr(Evaluate(th, Text, Nothing))
+            Catch ex As ArgumentException
+                Return ex.Message
+            End Try
         End Function
 
         Private Function Evaluate(ByVal th As Instance, ByVal Text As String, ByVal Locals As Dictionary(Of String, Object)) As Object
