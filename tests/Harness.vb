@@ -68,7 +68,7 @@ Public Class Harness
         Do Until Pending.IsCompleted OrElse Now > Deadline
             Dim Dialog As Form = Nothing
             Try
-                Dialog = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) Not Known.Contains(f) AndAlso f.Visible)
+                Dialog = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) Not Known.Contains(f) AndAlso f.Visible AndAlso f.Modal)
             Catch ex As InvalidOperationException
             End Try
             If Dialog IsNot Nothing AndAlso Not Answered Then
