@@ -84,7 +84,7 @@ Public Class FindTests
                        W.TabDetails.SearchData(0).FilterUnique = True
                        W.TabDetails.SearchData(0).FilterSeparator = ", "
                    End Sub)
-        Harness.CallPrivate("mnuFind_Click", W.mnuFilter, EventArgs.Empty)
+        Harness.CallPrivate("frmSearch_KeyDown", W, New KeyEventArgs(Keys.Control Or Keys.I))
         FindText("<{tag}>", "{tag}")
         Assert.That(Harness.UI(Function() W.tabAllFiles.SelectedTab.Text.Trim), [Is].EqualTo("Filter Result"))
         Assert.That(Harness.UI(Function() W.TabDetails.rtbCurrentText.Text), [Is].EqualTo("a, b, c"))

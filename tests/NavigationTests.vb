@@ -18,7 +18,7 @@ Public Class NavigationTests
         Harness.UI(Sub() W.chkFindWrap.Checked = False)
         FindTests.FindText("a")
         Assert.That(Nth, [Is].EqualTo("1"))
-        Click(W.btnFindNext)
+        Harness.CallPrivate("frmSearch_KeyDown", W, New KeyEventArgs(Keys.F3))
         Assert.That(Nth, [Is].EqualTo("2"))
         Assert.That(Harness.UI(Function() W.TabDetails.rtbCurrentText.SelectionStart), [Is].EqualTo(3))
         Click(W.btnFindLast)

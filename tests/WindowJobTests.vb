@@ -43,7 +43,7 @@ Public Class WindowJobTests
     <Test>
     Public Sub ReplaceModeFindReplacesTheSelectedMatchAndGoesToTheNext()
         FindTests.NewTab("cat cat")
-        Harness.CallPrivate("mnuFind_Click", W.mnuReplace, EventArgs.Empty)
+        Harness.CallPrivate("frmSearch_KeyDown", W, New KeyEventArgs(Keys.Control Or Keys.H))
         FindTests.FindText("cat", "dog")
         FindTests.FindText("cat", "dog")
         Harness.UI(Sub()
