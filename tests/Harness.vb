@@ -30,6 +30,16 @@ Public Class Harness
         Loop
     End Sub
 
+    ''' <summary>Closes the window as a user does once the session question has been answered (No).</summary>
+    <OneTimeTearDown>
+    Public Sub CloseProgram()
+        UI(Sub()
+               Window.GeneralSettings.FirstTime = False
+               Window.GeneralSettings.PreserveSession = False
+               Window.Close()
+           End Sub)
+    End Sub
+
     Friend Shared Function WaitFor(Of T As Form)() As T
         Dim Deadline As Date = Now.AddSeconds(60)
         Do While Now < Deadline
