@@ -14,9 +14,12 @@ Public Class Harness
 
     <OneTimeSetUp>
     Public Sub StartProgram()
-        For Each Name As String In {"Setup.cnf", "LastSession.cnf", "Favorites.cnf"}
-            File.Delete(Path.Combine(Folder, Name))
-        Next
+        ' No settings yet, a favourite saved before, and a session file left over though no
+        ' session is kept.
+        File.Delete(Path.Combine(Folder, "Setup.cnf"))
+        File.WriteAllText(Path.Combine(Folder, "Start.uc"), "")
+        File.WriteAllLines(Path.Combine(Folder, "Favorites.cnf"), {"Saved before::" & Path.Combine(Folder, "Start.uc")})
+        File.WriteAllText(Path.Combine(Folder, "LastSession.cnf"), "Text: left over")
         Dim App As New Thread(Sub() Call New Global.galraLix.My.MyApplication().Run(New String() {}))
         App.SetApartmentState(ApartmentState.STA)
         App.IsBackground = True
