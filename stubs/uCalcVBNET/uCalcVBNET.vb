@@ -623,8 +623,7 @@ Namespace uCalcVBNET
                         Continue Do
                     End If
                     Dim c As Criterion = BestCrit
-                    Dim Reported As Integer = Result.Where(Function(x) x.Criterion = c.Index).Count + Seen(c.Index)
-                    If c.StopAfter >= 0 AndAlso Reported >= c.StopAfter Then
+                    If c.StopAfter >= 0 AndAlso Seen(c.Index) >= c.StopAfter Then
                         Stopped.Add(c)
                         Continue Do
                     End If
@@ -632,11 +631,9 @@ Namespace uCalcVBNET
                     th.Skipped(c.Index) = th.Skipped(c.Index) + 1
                     If c.SkipOver OrElse th.Skipped(c.Index) <= c.StartAfter Then Continue Do
                     th.Skipped(c.Index) -= 1
+                    Seen(c.Index) += 1
                     Result.Add(Best)
                 Loop
-            Next
-            For Each c As Criterion In Crits
-                Seen(c.Index) += Result.Where(Function(x) x.Criterion = c.Index).Count
             Next
             Return Result
         End Function
