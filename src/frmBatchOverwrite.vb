@@ -17,9 +17,9 @@ Public Class frmBatchOverwrite
     End Sub
 
     Private Sub btnNoAll_Click(sender As System.Object, e As System.EventArgs) Handles btnNoAll.Click
-        ' No to All returns DialogResult.None and Yes to All returns OK, so callers must map these
+        ' No to All returns DialogResult.Ignore and Yes to All returns OK, so callers must map these
         ' two results to the "all" choices.
-        Me.DialogResult = System.Windows.Forms.DialogResult.None
+        Me.DialogResult = System.Windows.Forms.DialogResult.Ignore
         Me.Close()
     End Sub
     Private Sub btnCancel_Click(sender As System.Object, e As System.EventArgs) Handles btnCancel.Click

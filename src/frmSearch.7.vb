@@ -156,8 +156,9 @@ Partial Public Class frmSearch
             Case "CloseFile"
                 If Not IsCreatingTab Then
                     CloseTab(tabAllFiles.SelectedIndex)
+                Else
+                    CloseFileFromScript = True
                 End If
-                CloseFileFromScript = True
             Case "SaveFile"
             Case "OpenTransform", "OpenSearchCriteria"
                 Value = OpenSearchCriteria(CheckuCalcPath(Value, False))
@@ -424,6 +425,7 @@ Partial Public Class frmSearch
                     TransformPath = Value
 
                 Case "uCalcPath"
+                    GeneralSettings.uCalcPath = Value
                     UnSubstitutedPath = ""
                     ShortPath = ""
                     Do While Value.Length > 0
@@ -453,7 +455,7 @@ Partial Public Class frmSearch
                 Case "WordWrapMode"
 
                 Case "DefinitionFile"
-                    GeneralSettings.DefinitionFiles.Add(New DefinitionFileClass With {.FileName = Extract(Value, " "), .FileTypes = Remain(Value, " ").Trim})
+                    GeneralSettings.DefinitionFiles.Add(New DefinitionFileClass With {.FileName = Extract(Remain(SetupLine, ": "), "  "), .FileTypes = Remain(Remain(SetupLine, ": "), "  ")})
 
                 Case "RecentFiles"
                     InRecentFiles = True

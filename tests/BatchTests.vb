@@ -55,10 +55,10 @@ Public Class BatchTests
     <Test>
     Public Sub OverwriteDialogButtonsGiveTheirResults()
         Dim Results As New List(Of String)
-        For Each Click As Func(Of frmBatchOverwrite, Button) In {Function(d As frmBatchOverwrite) d.btnYes, Function(d As frmBatchOverwrite) d.btnYesAll, Function(d As frmBatchOverwrite) d.btnNo, Function(d As frmBatchOverwrite) d.btnCancel}
+        For Each Click As Func(Of frmBatchOverwrite, Button) In {Function(d As frmBatchOverwrite) d.btnYes, Function(d As frmBatchOverwrite) d.btnYesAll, Function(d As frmBatchOverwrite) d.btnNo, Function(d As frmBatchOverwrite) d.btnNoAll, Function(d As frmBatchOverwrite) d.btnCancel}
             Harness.AnswerDialog(Sub() Results.Add(New frmBatchOverwrite().ShowDialog().ToString), Sub(d) Click(DirectCast(d, frmBatchOverwrite)).PerformClick())
         Next
-        Assert.That(Results, [Is].EqualTo({"Yes", "OK", "No", "Cancel"}))
+        Assert.That(Results, [Is].EqualTo({"Yes", "OK", "No", "Ignore", "Cancel"}))
     End Sub
 
     <Test>
@@ -110,6 +110,10 @@ Public Class BatchTests
         Harness.UI(Sub() W.cmbFind.Text = "b")
         Eval("Do(""FindLast"")")
         Assert.That(Harness.UI(Function() W.TabDetails.rtbCurrentText.SelectionStart), [Is].EqualTo(4))
+        Dim Tabs As Integer = Harness.UI(Function() W.tabAllFiles.TabCount)
+        Eval("Do(""CloseFile"")")
+        Eval("Do(""NewFile"")")
+        Assert.That(Harness.UI(Function() W.tabAllFiles.TabCount), [Is].EqualTo(Tabs))
         File.Delete(FileName)
     End Sub
 

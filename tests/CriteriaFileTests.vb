@@ -90,19 +90,23 @@ Public Class CriteriaFileTests
     <Test>
     Public Sub SessionIsKeptOnCloseAndRestoredFromTheFile()
         Dim Session As String = Path.Combine(Harness.Folder, "LastSession.cnf")
+        Dim KeptFile As String = Path.Combine(Path.GetTempPath, "galraLix-kept.txt")
+        File.WriteAllText(KeptFile, "file text")
         FindTests.NewTab("kept text")
+        Harness.CallPrivate("CreateNewTab", KeptFile, "")
         Harness.UI(Sub() W.GeneralSettings.FirstTime = True)
         Harness.AnswerDialog(Sub() Harness.CallOn(W, "frmSearch_FormClosing", W, New FormClosingEventArgs(CloseReason.UserClosing, False)), Sub(Box) Harness.Reply(Box, "Yes"))
         StringAssert.Contains("PreserveSession: True", File.ReadAllText(Path.Combine(Harness.Folder, "Setup.cnf")))
         StringAssert.Contains("Text: kept text", File.ReadAllText(Session))
         FindTests.NewTab("other")
         Harness.CallPrivate("RunSetup", Session, 0)
-        Assert.That(Harness.UI(Function() W.TabDetails.rtbCurrentText.Text), [Is].EqualTo("kept text"))
+        Assert.That(Harness.UI(Function() W.tabAllFiles.TabPages.Cast(Of TabPage).Select(Function(p) CType(p.Tag, TabDetailsObj).rtbCurrentText.Text).ToArray), [Is].EqualTo({"other", "kept text", "file text"}))
         Harness.UI(Sub()
                        W.GeneralSettings.PreserveSession = False
                        W.SaveSetup()
                    End Sub)
         File.Delete(Session)
+        File.Delete(KeptFile)
     End Sub
 
     <Test>
@@ -121,14 +125,21 @@ Public Class CriteriaFileTests
         Harness.UI(Sub() W.GeneralSettings.StatsFileNameFormula = "Path(0) + ""s.txt""")
         Changed("Stats file")
         StringAssert.Contains("StatsFileName: Path(0) + ""s.txt""", File.ReadAllText(Setup))
-        Harness.UI(Sub() W.GeneralSettings.StatsFileNameFormula = "")
+        Harness.UI(Sub() W.GeneralSettings.uCalcPath = Path.GetTempPath)
+        Changed("Path")
+        Harness.UI(Sub()
+                       W.GeneralSettings.StatsFileNameFormula = ""
+                       W.GeneralSettings.uCalcPath = ""
+                   End Sub)
         Harness.CallPrivate("RunSetup", Setup, 0)
         Assert.That(Harness.UI(Function() W.GeneralSettings.StatsFileNameFormula), [Is].EqualTo("Path(0) + ""s.txt"""))
+        Assert.That(Harness.UI(Function() W.GeneralSettings.uCalcPath), [Is].EqualTo(Path.GetTempPath))
         Changed("Reset")
         Assert.That(File.Exists(Setup), [Is].False)
         Harness.UI(Sub()
-                       W.GeneralSettings = New SettingsProperties
-                       W.SaveSetup()
+                       W.GeneralSettings.StatsFileNameFormula = New SettingsProperties().StatsFileNameFormula
+                       W.GeneralSettings.uCalcPath = New SettingsProperties().uCalcPath
                    End Sub)
+        Changed("Path")
     End Sub
 End Class
