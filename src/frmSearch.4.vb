@@ -155,14 +155,8 @@ Partial Public Class frmSearch
                 End If
 
 
-                TabDetails.NewEditor.rtbUserText_SelectionChanged(Nothing, Nothing)
-
                 If IncrementalSearchNext Then
                     IncrementalSearchNext = False
-
-                    'ucFind will SelectORToggle the current match (line)
-                    TabDetails.MustPerformFullSearch = True
-                    Find(1)
 
                     'Position of the caret
                     Dim Y As Integer = TabDetails.rtbCurrentText.GetPositionFromCharIndex(TabDetails.rtbCurrentText.SelectionStart).Y
@@ -200,6 +194,8 @@ Partial Public Class frmSearch
 
         If IsPerformingSearch Then
             DisplayStatus(False)
+            ' The status bar shows the selected match's place once the search has ended.
+            TabDetails.NewEditor.rtbUserText_SelectionChanged(Nothing, Nothing)
         End If
 
     End Sub

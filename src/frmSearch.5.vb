@@ -320,12 +320,17 @@ Partial Public Class frmSearch
             For i = 1 To TabDetails.SearchData.Count - 1
                 TabDetails.SearchData(i).rtbReplace.TabStop = value <> FindModeEnum.Find
             Next
+            toolstripFind.PerformLayout()
 
         End Set
 
     End Property
 
     Private Sub frmSearch_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+
+        ' The character of a key taken as a command below doesn't reach the editor (Mono's box
+        ' takes Ctrl+H as Backspace); the editor still sees the key go down.
+        If e.Control AndAlso {Keys.F, Keys.H, Keys.R, Keys.I, Keys.N, Keys.O, Keys.S}.Contains(e.KeyCode) Then e.SuppressKeyPress = True : e.Handled = False
 
         If e.Control Then
             If e.KeyCode = Keys.F OrElse e.KeyCode = Keys.I OrElse e.KeyCode = Keys.H OrElse e.KeyCode = Keys.R Then

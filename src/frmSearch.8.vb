@@ -221,13 +221,19 @@ Partial Public Class frmSearch
             btnFilter.Visible = False
             btnTransform.Visible = False
 
-            ' Mono sizes the panel to one row of strips and gives a ToolStripTextBox no preferred
-            ' width, so the panel is held to two rows and the nth box to its width.
+            ' Mono sizes the panel to one row of strips, keeps a strip at its first width and
+            ' gives a ToolStripTextBox no preferred width, so the panel is held to two rows, the
+            ' find strip stretches across the first, and the nth and go-to boxes keep their widths.
             Me.ToolStripContainer1.TopToolStripPanel.MinimumSize = New Drawing.Size(0, 50)
             txtFind_nth.TextBox.MinimumSize = New Drawing.Size(70, 0)
+            For Each Box As ToolStripTextBox In {txtRow, txtCol, txtPos, txtSelectionLength}
+                Box.TextBox.MinimumSize = New Drawing.Size(100, 0)
+            Next
+            toolstripFind.Stretch = True
             toolstripNavigate.Parent = Me.ToolStripContainer1.TopToolStripPanel
             toolstripNavigate.Location = New Drawing.Point(3, 25)
             toolstripFind.Location = New Drawing.Point(3, 0)
+            toolstripFind.Width = Me.ToolStripContainer1.TopToolStripPanel.Width
 
             OpenCriteriaFileDialog.Title = "Open uCalc Search Criteria File"
             SaveCriteriaFileDialog.Title = "Save uCalc Search Criteria File As"
@@ -439,10 +445,10 @@ Partial Public Class frmSearch
         TabDetails.MustReloadDefinitions = True
 
         ' ItemClicked comes before CheckOnClick toggles the item, so Checked still holds the state
-        ' being left.
+        ' being left, and the highlight runs once the item is checked.
         If e.ClickedItem Is mnuHighlightResults Then
             If Not mnuHighlightResults.Checked Then
-                HighlightResultsIfNecessary()
+                BeginInvoke(New MethodInvoker(AddressOf HighlightResultsIfNecessary))
             Else
                 ' Reloading the text through an empty string makes it plain text, which drops the
                 ' highlight formatting (Mono ignores setting Text to itself).

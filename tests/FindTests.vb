@@ -89,4 +89,19 @@ Public Class FindTests
         Assert.That(Harness.UI(Function() W.tabAllFiles.SelectedTab.Text.Trim), [Is].EqualTo("Filter Result"))
         Assert.That(Harness.UI(Function() W.TabDetails.rtbCurrentText.Text), [Is].EqualTo("a, b, c"))
     End Sub
+
+    <Test>
+    Public Sub FindStripShowsEachItemInItsPlaceInEveryModeAndAfterASearch()
+        NewTab("a b a")
+        FindText("a")
+        For Each Key As Keys In {Keys.I, Keys.H, Keys.F}
+            Harness.CallPrivate("frmSearch_KeyDown", W, New KeyEventArgs(Keys.Control Or Key))
+            Dim Shown As List(Of ToolStripItem) = Harness.UI(Function() W.toolstripFind.Items.Cast(Of ToolStripItem).Where(Function(i) i.Available).ToList)
+            Assert.That(Shown.Last, [Is].SameAs(W.btnMultiSearchOpen))
+            For i As Integer = 0 To Shown.Count - 1
+                Assert.That(Harness.UI(Function() Shown(i).Placement), [Is].EqualTo(ToolStripItemPlacement.Main), Shown(i).Name)
+                If i > 0 Then Assert.That(Harness.UI(Function() Shown(i).Bounds.Left), [Is].GreaterThanOrEqualTo(Harness.UI(Function() Shown(i - 1).Bounds.Right)), Shown(i).Name)
+            Next
+        Next
+    End Sub
 End Class

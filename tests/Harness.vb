@@ -105,6 +105,19 @@ Public Class Harness
         Next
     End Sub
 
+    ''' <summary>
+    ''' Presses Escape (a drop-down left open takes the keys), clicks near Target's top left corner
+    ''' and presses Keys (in xdotool's names), as a user does, each once the window has taken the last.
+    ''' </summary>
+    Friend Shared Sub PressKeys(ByVal Target As Control, ByVal Keys As String)
+        Dim Corner As Drawing.Point = UI(Function() Target.PointToScreen(Drawing.Point.Empty))
+        For Each Command As String In {"key Escape", "mousemove " & Corner.X + 5 & " " & Corner.Y + 5 & " click 1", "key " & Keys}
+            Process.Start("xdotool", Command).WaitForExit()
+            Thread.Sleep(500)
+            UI(Sub() Application.DoEvents())
+        Next
+    End Sub
+
     ''' <summary>Calls a private handler of another object of the program (an editor's box, a dialog).</summary>
     Friend Shared Function CallOn(ByVal Target As Object, ByVal Name As String, ParamArray Args() As Object) As Object
         Return UI(Function() Target.GetType().InvokeMember(Name, BindingFlags.InvokeMethod Or BindingFlags.GetProperty Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance, Nothing, Target, Args))

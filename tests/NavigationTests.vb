@@ -14,7 +14,7 @@ Public Class NavigationTests
 
     <Test>
     Public Sub FirstNextPreviousLastAndWrapAtBothEnds()
-        FindTests.NewTab("a1 a2 a3")
+        FindTests.NewTab("a1 a2" & vbLf & "a3")
         Harness.UI(Sub() W.chkFindWrap.Checked = False)
         FindTests.FindText("a")
         Assert.That(Nth, [Is].EqualTo("1"))
@@ -23,6 +23,7 @@ Public Class NavigationTests
         Assert.That(Harness.UI(Function() W.TabDetails.rtbCurrentText.SelectionStart), [Is].EqualTo(3))
         Click(W.btnFindLast)
         Assert.That(Nth, [Is].EqualTo("3"))
+        Assert.That(Harness.UI(Function() W.lblRow.Text & W.lblCol.Text & W.lblPos.Text), [Is].EqualTo("Row: 2  Col: 1  Pos: 7"))
         Click(W.btnFindNext)
         Assert.That(Nth, [Is].EqualTo("3"))
         Harness.UI(Sub() W.chkFindWrap.Checked = True)

@@ -134,6 +134,9 @@ Public Class PanelTests
         Assert.That(Harness.UI(Function() W.lblSelectionLength.Text), [Is].EqualTo("  Sel: 2"))
         Harness.CallPrivate("lblRow_Click", W.lblRow, EventArgs.Empty)
         Assert.That(Harness.UI(Function() W.toolstripRowColEdit.Visible), [Is].True)
+        For Each Box As ToolStripTextBox In {W.txtRow, W.txtCol, W.txtPos, W.txtSelectionLength}
+            Assert.That(Harness.UI(Function() Box.Width), [Is].GreaterThanOrEqualTo(TextRenderer.MeasureText("12345", Box.Font).Width), Box.Name)
+        Next
         Harness.UI(Sub()
                        W.txtRow.Text = "+1"
                        W.txtCol.Text = "2"

@@ -23,6 +23,7 @@ Public Class WindowJobTests
         Harness.UI(Sub() W.mnuHighlightResults.PerformClick())
         Assert.That(ColourAt(4), [Is].EqualTo("WindowText"))
         Harness.UI(Sub() W.mnuHighlightResults.PerformClick())
+        Assert.That({ColourAt(0), ColourAt(2), ColourAt(4)}, [Is].EqualTo({"Red", "WindowText", "Red"}))
     End Sub
 
     <Test>
@@ -33,17 +34,21 @@ Public Class WindowJobTests
                        W.cmbFind.Text = "ab"
                    End Sub)
         Thread.Sleep(600)
-        Assert.That(Found, [Is].EqualTo(" of 3"))
+        Assert.That(Harness.UI(Function() W.txtFind_nth.Text & Found() & "|" & W.TabDetails.rtbCurrentText.SelectedText), [Is].EqualTo("1 of 3|ab"))
         Harness.UI(Sub() W.cmbFind.Text = "abd")
         Thread.Sleep(600)
-        Assert.That(Found, [Is].EqualTo(" of 1"))
+        Assert.That(Harness.UI(Function() W.txtFind_nth.Text & Found() & "|" & W.TabDetails.rtbCurrentText.SelectionStart), [Is].EqualTo("1 of 1|4"))
         Harness.UI(Sub() W.mnuIncrementalSearch.Checked = False)
     End Sub
 
     <Test>
     Public Sub ReplaceModeFindReplacesTheSelectedMatchAndGoesToTheNext()
         FindTests.NewTab("cat cat")
-        Harness.CallPrivate("frmSearch_KeyDown", W, New KeyEventArgs(Keys.Control Or Keys.H))
+        Harness.PressKeys(W.TabDetails.rtbCurrentText, "Home shift+Right shift+Right shift+Right ctrl+h")
+        Assert.That(Harness.UI(Function() W.TabDetails.rtbCurrentText.Text & "|" & W.cmbFind.Text), [Is].EqualTo("cat cat|cat"))
+        Dim Before As String = Found()
+        Harness.PressKeys(W.TabDetails.rtbCurrentText, "Home")
+        Assert.That(Found, [Is].EqualTo(Before), "a click after Ctrl+H is no Ctrl+click")
         FindTests.FindText("cat", "dog")
         FindTests.FindText("cat", "dog")
         Harness.UI(Sub()
