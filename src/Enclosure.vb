@@ -195,12 +195,12 @@ Public Class SearchDataDetails
 
     ''' <summary>
     ''' The "C. Files" criteria: last written between the start and end dates (whole days), size
-    ''' within the bounds, and any of the attributes. A file with no attribute but Normal counts as
-    ''' Archive.
+    ''' within the bounds, and any of the attributes. Every file counts as Archive, as a written file
+    ''' does on Windows (Mono never reports it); one with no attribute but Normal as Archive only.
     ''' </summary>
     Friend Function Match(ByVal FileName As String) As Boolean
         Dim Info As New IO.FileInfo(FileName)
-        Dim FileAttributes As Integer = Info.Attributes
+        Dim FileAttributes As Integer = Info.Attributes Or FileAttribute.Archive
         If Info.Attributes = IO.FileAttributes.Normal Then FileAttributes = FileAttribute.Archive
         Return Info.LastWriteTime.Date >= DateStart.Date AndAlso Info.LastWriteTime.Date <= DateEnd.Date AndAlso _
             Info.Length >= MinFileSize AndAlso Info.Length <= MaxFileSize AndAlso (FileAttributes And Attributes) <> 0

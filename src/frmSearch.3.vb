@@ -98,9 +98,12 @@ Partial Public Class frmSearch
         End If
 
         ' After the wrap/clamp step, nth is always between 1 and TotalMatches, so the placeholder
-        ' at index 0 is never selected here.
-        With MatchList(TabDetails.nth)
+        ' at index 0 is never selected here. The list is shared by all open files, so the tab
+        ' switched to takes the position over.
+        i = TabDetails.nth
+        With MatchList(i)
             tabAllFiles.SelectedIndex = .TabIndex
+            TabDetails.nth = i
             ' Start is 1-based but RichTextBox indexes from 0, so Start = 1 selects from the first
             ' character.
             TabDetails.rtbCurrentText.Select(.Start - 1, .Length)

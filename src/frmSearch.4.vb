@@ -263,6 +263,10 @@ Partial Public Class frmSearch
         ' IsReplaceAll is True only for the duration of this call.
         IsReplaceAll = True
         CreateNewTab(text, "")
+        ' The result tab searches with, and shows, the criteria of the tab it copies, as the file
+        ' search's does.
+        CopyTabDetails(OldTabDetails, TabDetails)
+        If btnCommonSearch.Checked = False Then UpdateSearchTable(-1)
         TabDetails.PreviousTabFileName = OldTabDetails.FileName
         TabDetails.rtbCurrentText.Text = OldTabDetails.rtbCurrentText.Text
         TabDetails.MustReloadDefinitions = True

@@ -265,7 +265,7 @@ Partial Public Class frmSearch
     End Sub
 
     Private Sub lblCloseFile_Click(sender As System.Object, e As System.EventArgs) Handles lblTabHoverX.Click, lblTabCurrentX.Click
-        CloseTab(FileToClose)
+        CloseTab(If(sender Is lblTabCurrentX, tabAllFiles.SelectedIndex, FileToClose))
     End Sub
 
     Private Property FindMode() As FindModeEnum

@@ -145,6 +145,10 @@ Public Class FileSearchTests
         Dim FileName As String = Path.Combine(Folder, "a.txt")
         Dim Criteria As New SearchDataDetails
         Assert.That(Criteria.Match(FileName), [Is].True, "a plain file counts as Archive")
+        Dim Locked As String = Path.Combine(Folder, ".locked")
+        File.WriteAllText(Locked, "x")
+        File.SetAttributes(Locked, FileAttributes.ReadOnly)
+        Assert.That(Criteria.Match(Locked), [Is].True, "so does a read-only dot-file")
         Criteria.DateEnd = Today.AddDays(-1)
         Assert.That(Criteria.Match(FileName), [Is].False, "written after the end date")
         Criteria.DateEnd = Today

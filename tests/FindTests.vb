@@ -73,6 +73,19 @@ Public Class FindTests
         Assert.That(Harness.UI(Function() W.tabAllFiles.SelectedTab.Text.Trim), [Is].EqualTo("Replace All Result"))
         Assert.That(Harness.UI(Function() W.TabDetails.rtbCurrentText.Text), [Is].EqualTo("one dog, two dogs"))
         Assert.That(TabText(Source), [Is].EqualTo("one cat, two cats"))
+        Harness.UI(Sub() W.btnCommonSearch.Checked = False)
+        NewTab("blue blue")
+        Harness.UI(Sub()
+                       W.MultiSearch = True
+                       W.TabDetails.SearchData(1).rtbFind.Text = "blue"
+                       W.TabDetails.SearchData(1).rtbReplace.Text = "x"
+                   End Sub)
+        Harness.CallPrivate("btnReplaceAll_Click", Nothing, EventArgs.Empty)
+        Harness.UI(Sub()
+                       W.MultiSearch = False
+                       W.btnCommonSearch.Checked = True
+                   End Sub)
+        Assert.That(Harness.UI(Function() W.TabDetails.rtbCurrentText.Text), [Is].EqualTo("x x"), "with the tab's own criteria")
     End Sub
 
     <Test>

@@ -80,6 +80,12 @@ Public Class PanelTests
         Harness.UI(Sub() W.gridDefinitions.Rows(0).Selected = True)
         Harness.CallPrivate("gridDefinitions_KeyDown", W.gridDefinitions, New KeyEventArgs(Keys.Insert))
         Assert.That(Harness.UI(Function() W.gridDefinitions.RowCount), [Is].EqualTo(3))
+        Harness.UI(Sub()
+                       W.UpdateDefinitionGrid("Token: [a-z", True)
+                       W.TabDetails.MustReloadDefinitions = True
+                   End Sub)
+        FindTests.FindText("cat")
+        Assert.That(Found, [Is].EqualTo(" of 2"), "a token that is no pattern is left out")
         Harness.UI(Sub() W.UpdateDefinitionGrid("", True))
     End Sub
 
@@ -91,6 +97,12 @@ Public Class PanelTests
         Harness.CallPrivate("lblCreateNewTab_Click", Nothing, EventArgs.Empty)
         Dim Count As Func(Of Integer) = Function() Harness.UI(Function() W.tabAllFiles.TabCount)
         Assert.That(Count(), [Is].EqualTo(4))
+        Harness.UI(Sub() W.tabAllFiles.SelectedIndex = 0)
+        Dim Second As TabPage = Harness.UI(Function() W.tabAllFiles.TabPages(1))
+        Dim Hovered As Drawing.Rectangle = Harness.UI(Function() W.tabAllFiles.GetTabRect(1))
+        Harness.CallPrivate("tabAllFiles_MouseMove", W.tabAllFiles, New MouseEventArgs(MouseButtons.None, 0, Hovered.X + 2, Hovered.Y + 2, 0))
+        Harness.CallPrivate("lblCloseFile_Click", W.lblTabCurrentX, EventArgs.Empty)
+        Assert.That(Harness.UI(Function() W.tabAllFiles.TabPages(0)), [Is].SameAs(Second), "the selected tab's X closes the selected tab")
         Harness.UI(Sub() W.tabAllFiles.SelectedIndex = 1)
         Harness.CallPrivate("ToolStripMenuCloseRight_Click", Nothing, EventArgs.Empty)
         Assert.That(Count(), [Is].EqualTo(2))

@@ -60,16 +60,22 @@ Public Class WindowJobTests
 
     <Test>
     Public Sub AllOpenFilesSearchesEveryTabAndNextMovesAcrossThem()
-        FindTests.NewTab("q one")
+        FindTests.NewTab("QA one qa")
         Dim First As Integer = Harness.UI(Function() W.tabAllFiles.SelectedIndex)
         Harness.CallPrivate("lblCreateNewTab_Click", Nothing, EventArgs.Empty)
-        Harness.UI(Sub() W.TabDetails.rtbCurrentText.Text = "q two q")
+        Harness.UI(Sub() W.TabDetails.rtbCurrentText.Text = "Qa two qA zzzz")
         Harness.UI(Sub()
                        W.tabAllFiles.SelectedIndex = First
                        W.cmbSearchIn.SelectedIndex = 2
                    End Sub)
-        FindTests.FindText("q")
-        Assert.That(Found, [Is].EqualTo(" of 3"))
+        FindTests.FindText("qa")
+        Dim Walk As New List(Of String)
+        For Each Button As ToolStripItem In {W.btnFindNext, W.btnFindNext, W.btnFindNext, W.btnFindPrevious}
+            Walk.Add(Harness.UI(Function() W.txtFind_nth.Text & Found() & " " & (W.tabAllFiles.SelectedIndex - First) & W.TabDetails.rtbCurrentText.SelectedText))
+            Harness.UI(Sub() Button.PerformClick())
+        Next
+        Assert.That(Walk, [Is].EqualTo({"1 of 4 0QA", "2 of 4 0qa", "3 of 4 1Qa", "4 of 4 1qA"}))
+        Assert.That(Harness.UI(Function() W.txtFind_nth.Text & W.TabDetails.rtbCurrentText.SelectedText), [Is].EqualTo("3Qa"))
         Harness.UI(Sub() W.btnFindLast.PerformClick())
         Assert.That(Harness.UI(Function() W.tabAllFiles.SelectedIndex), [Is].EqualTo(First + 1))
         Harness.UI(Sub() W.cmbSearchIn.SelectedIndex = 1)

@@ -263,7 +263,11 @@ Namespace uCalcVBNET
                 Case "stopafter"
                     If c Is Nothing Then th.StopAfter = n Else c.StopAfter = n
                 Case "token"
-                    th.Tokens.Add(New Regex("\G(?:" & Split(Value, "~~")(0).Trim & ")", RegexOptions.IgnoreCase))
+                    ' A token that isn't a valid pattern is left out, and the search goes on without it.
+                    Try
+                        th.Tokens.Add(New Regex("\G(?:" & Split(Value, "~~")(0).Trim & ")", RegexOptions.IgnoreCase))
+                    Catch ex As ArgumentException
+                    End Try
                 Case "include"
                     Dim Saved As Criterion = th.Current
                     ucRun("File", Value, 0, Threads.IndexOf(th))
