@@ -233,6 +233,10 @@ Partial Public Class frmSearch
     End Sub
 
     Private Sub lblTabHoverX_MouseLeave(sender As Object, e As EventArgs) Handles lblTabHoverX.MouseLeave, lblCloseCriteria.MouseLeave, lblTabCurrentX.MouseLeave
+        ' Mono remakes the label's window when its border changes, and raises MouseLeave then
+        ' though the pointer is still on the label; only a pointer that is off it leaves.
+        Dim Lbl As Label = CType(sender, Label)
+        If Lbl.Visible AndAlso Lbl.Parent.RectangleToScreen(Lbl.Bounds).Contains(MousePosition) Then Exit Sub
         If sender Is lblTabHoverX Then
             TabHoverX = False
         End If
