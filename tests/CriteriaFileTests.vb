@@ -10,6 +10,7 @@ Public Class CriteriaFileTests
     <TearDown>
     Public Sub RemoveFile()
         File.Delete(CriteriaFile)
+        Harness.UI(Sub() W.UpdateDefinitionGrid("", True))
     End Sub
 
     ''' <summary>Two rows made as a user does, with settings in the property grid's fields.</summary>
