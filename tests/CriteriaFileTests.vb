@@ -8,7 +8,7 @@ Public Class CriteriaFileTests
     Private ReadOnly CriteriaFile As String = Path.Combine(Path.GetTempPath, "galraLix-criteria.uc")
 
     <TearDown>
-    Public Sub RemoveFile()
+    Public Sub RemoveFileAndDefinitions()
         File.Delete(CriteriaFile)
         Harness.UI(Sub() W.UpdateDefinitionGrid("", True))
     End Sub

@@ -112,10 +112,15 @@ Public Class Harness
     Friend Shared Sub PressKeys(ByVal Target As Control, ByVal Keys As String)
         Dim Corner As Drawing.Point = UI(Function() Target.PointToScreen(Drawing.Point.Empty))
         For Each Command As String In {"key Escape", "mousemove " & Corner.X + 5 & " " & Corner.Y + 5 & " click 1", "key " & Keys}
-            Process.Start("xdotool", Command).WaitForExit()
-            Thread.Sleep(500)
-            UI(Sub() Application.DoEvents())
+            Xdotool(Command)
         Next
+    End Sub
+
+    ''' <summary>Runs one xdotool command (in its own words) and lets the window take what it did.</summary>
+    Friend Shared Sub Xdotool(ByVal Command As String)
+        Process.Start("xdotool", Command).WaitForExit()
+        Thread.Sleep(500)
+        UI(Sub() Application.DoEvents())
     End Sub
 
     ''' <summary>Calls a private handler of another object of the program (an editor's box, a dialog).</summary>

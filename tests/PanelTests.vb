@@ -116,9 +116,7 @@ Public Class PanelTests
         ' A real click, once the pointer has rested on the selected tab's X for a second; then it moves off.
         Harness.CallPrivate("lblCreateNewTab_Click", Nothing, EventArgs.Empty)
         Dim OnX As Drawing.Point = Harness.UI(Function() W.lblTabCurrentX.PointToScreen(New Drawing.Point(5, 5)))
-        Process.Start("xdotool", "mousemove " & OnX.X & " " & OnX.Y & " sleep 1 click 1 mousemove_relative 0 100").WaitForExit()
-        Threading.Thread.Sleep(500)
-        Harness.UI(Sub() Application.DoEvents())
+        Harness.Xdotool("mousemove " & OnX.X & " " & OnX.Y & " sleep 1 click 1 mousemove_relative 0 100")
         Assert.That(Count(), [Is].EqualTo(1), "the click on the selected tab's X closes it")
     End Sub
 
