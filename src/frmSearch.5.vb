@@ -236,7 +236,7 @@ Partial Public Class frmSearch
         ' Mono remakes the label's window when its border changes, and raises MouseLeave then
         ' though the pointer is still on the label; only a pointer that is off it leaves.
         Dim Lbl As Label = CType(sender, Label)
-        If Lbl.Visible AndAlso Lbl.Parent.RectangleToScreen(Lbl.Bounds).Contains(MousePosition) Then Exit Sub
+        If Lbl.Visible AndAlso Lbl.Parent IsNot Nothing AndAlso Lbl.Parent.RectangleToScreen(Lbl.Bounds).Contains(MousePosition) Then Exit Sub
         If sender Is lblTabHoverX Then
             TabHoverX = False
         End If

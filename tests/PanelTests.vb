@@ -36,7 +36,11 @@ Public Class PanelTests
         TypeInRow(2, "green")
         Harness.UI(Sub() W.btnFind.PerformButtonClick())
         Assert.That(Found, [Is].EqualTo(" of 4"))
-        Harness.CallPrivate("radio_KeyDown", W.TabDetails.SearchData(2).radioSelected, New KeyEventArgs(Keys.Delete))
+        ' The green row goes with its x; Mono then raises MouseLeave on the removed label.
+        Dim Close As Label = Harness.UI(Function() W.TabDetails.SearchData(2).lblClose)
+        Harness.CallPrivate("lblCloseCriteria_Click", Close, EventArgs.Empty)
+        Harness.CallPrivate("lblTabHoverX_MouseLeave", Close, EventArgs.Empty)
+        Assert.That(Harness.UI(Function() W.TabDetails.SearchData.Count), [Is].EqualTo(4))
         Dim Radio As RadioButton = Harness.UI(Function() W.TabDetails.SearchData(1).radioSelected)
         Harness.CallPrivate("SearchCriteria_Enter", Radio, EventArgs.Empty)
         Harness.CallPrivate("radio_KeyDown", Radio, New KeyEventArgs(Keys.Delete))
