@@ -93,7 +93,7 @@ Public Class Editor
                         .Matches += 1
                         Me.SelectionBackColor = .BackColor
                         Me.SelectionColor = .ForeColor
-                        If .Font IsNot Nothing Then Me.Font = .Font
+                        If .Font IsNot Nothing Then Me.SelectionFont = .Font
                     End With
                     ' Collapsing the selection to its end lets the new colours show and keeps the
                     ' next click from reusing this range.

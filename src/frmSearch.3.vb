@@ -381,10 +381,10 @@ Partial Public Class frmSearch
                     StringDef = Extract(Text, "~~").Trim
                     If StringDef.Length Then
                         ' After a Token segment, the next segment becomes Value2 only if it does
-                        ' not start with "# " and its second character is not a letter.
+                        ' not start with "# " and its second character, if any, is not a letter.
                         ' "Properties: ..." has the letter "r" second, so it is left for the next
                         ' pass of the loop.
-                        If Not (StringDef.StartsWith("# ") OrElse StringDef.Substring(1, 1).ToLower <> StringDef.Substring(1, 1).ToUpper) Then
+                        If Not (StringDef.StartsWith("# ") OrElse Mid(StringDef, 2, 1).ToLower <> Mid(StringDef, 2, 1).ToUpper) Then
                             Text = Remain(Text, "~~").Trim
                             gridDefinitions(3, r).Value = StringDef
                         End If

@@ -58,9 +58,9 @@ Partial Public Class frmSearch
             ElseIf cmbSearchIn.SelectedIndex = 3 Then
 
                 If TabDetails.TabName = "Search Result" AndAlso mnuIncrementalSearch.Checked = True Then
-                    ' Repeated incremental file searches close the last tab before a new result
-                    ' tab is made, so results do not pile up.
-                    CloseTab(tabAllFiles.TabPages.Count - 1)
+                    ' Repeated incremental file searches close the current result tab before a new
+                    ' result tab is made, so results do not pile up.
+                    CloseTab(tabAllFiles.SelectedIndex)
                 End If
 
                 ' FileSearchTabDetails takes the current tab's settings before the result tab is
@@ -228,7 +228,8 @@ Partial Public Class frmSearch
 
     Private Sub btnFindFirst_DoubleClick(sender As System.Object, e As System.EventArgs) Handles btnFindFirst.DoubleClick
         Find(0, 1)
-        ' Selects the first tab that has any matches. TabDetails is reassigned on every pass.
+        ' Selects the first tab that has any matches. TabDetails is reassigned on every pass, and
+        ' ends on the selected tab's.
         For I As Integer = 0 To (tabAllFiles.TabCount - 1)
             TabDetails = tabAllFiles.TabPages(I).Tag
             If TabDetails.OccurenceCount > 0 Then
@@ -237,6 +238,7 @@ Partial Public Class frmSearch
             End If
 
         Next
+        TabDetails = tabAllFiles.SelectedTab.Tag
 
 
     End Sub
@@ -631,7 +633,7 @@ Partial Public Class frmSearch
                 Try
                     ' A subdirectory gets a placeholder, and so an expand sign, only if it has
                     ' subdirectories or files matching the mask.
-                    If Dirs.GetDirectories.Count > 0 OrElse Dirs.GetFiles(txtFileMask.Text).Count > 0 Then
+                    If Dirs.GetDirectories.Count > 0 OrElse FileMaskArray.Any(Function(Mask) Dirs.GetFiles(Trim(Mask)).Count > 0) Then
                         ChildNode.Nodes.Add(Dirs.Name, ".PlaceHolder.")
                     End If
 

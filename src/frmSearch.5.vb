@@ -400,13 +400,14 @@ Partial Public Class frmSearch
             txtSelectionLength.Text = CInt(txtSelectionLength.Text) + rtb.SelectionLength
         End If
 
-        ' The row is clamped to the line count and made 0-based.
+        ' The row is clamped to the line count and made 0-based; an empty text has row 0 and no
+        ' columns.
         Dim row As Integer = _
-              Math.Min(CInt(txtRow.Text), _
-              rtb.Lines.Count) - 1
+              Math.Max(0, Math.Min(CInt(txtRow.Text), _
+              rtb.Lines.Count) - 1)
         Dim col As Integer = _
             Math.Min(CInt(txtCol.Text) - 1, _
-            rtb.Lines(row).Length)
+            If(rtb.Lines.Count = 0, 0, rtb.Lines(row).Length))
 
         If sender Is txtPos Then
             ' The 1-based position is made 0-based and clamped to the text. For example, "5"

@@ -187,7 +187,8 @@ Partial Public Class frmSearch
 
         ElseIf e.KeyCode = Keys.Delete Then
             ' Delete goes through the close handler so removal and rebuilding happen in one place.
-            lblCloseCriteria_Click(TabDetails.SearchData(t).lblClose, New EventArgs)
+            ' The general row's close label is the header's x, which removes all criteria.
+            lblCloseCriteria_Click(If(t = 0, lblCloseCriteria, TabDetails.SearchData(t).lblClose), New EventArgs)
 
         End If
     End Sub

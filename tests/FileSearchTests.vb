@@ -19,7 +19,10 @@ Public Class FileSearchTests
 
     <TearDown>
     Public Sub RemoveFiles()
-        Harness.UI(Sub() W.cmbSearchIn.SelectedIndex = 1)
+        Harness.UI(Sub()
+                       W.cmbSearchIn.SelectedIndex = 1
+                       W.txtFileMask.Text = "*.*"
+                   End Sub)
         Directory.Delete(Folder, True)
     End Sub
 
@@ -45,8 +48,10 @@ Public Class FileSearchTests
     <Test>
     Public Sub TreeShowsTheFolderAndOpensAFileIntoATabAndRecentFiles()
         FindTests.NewTab("")
+        Harness.UI(Sub() W.txtFileMask.Text = "*.log;*.txt")
         OpenFolder(Folder)
         Assert.That(Node(Folder), [Is].Not.Null)
+        Assert.That(Harness.UI(Function() Node(Path.Combine(Folder, "sub")).Nodes.Count), [Is].EqualTo(1), "a folder holding files of the second mask can be expanded")
         Assert.That(Node(Path.Combine(Folder, "a.txt")), [Is].Not.Null)
         Harness.UI(Sub() W.trvFileList.SelectedNode = Node(Path.Combine(Folder, "a.txt")))
         Harness.CallPrivate("trvFileList_KeyDown", W.trvFileList, New KeyEventArgs(Keys.Enter))
@@ -90,6 +95,15 @@ Public Class FileSearchTests
                        Assert.That(W.TabDetails.rtbCurrentText.SelectionStart, [Is].EqualTo(15))
                        Assert.That(W.TabDetails.rtbCurrentText.SelectedText, [Is].EqualTo("needle"))
                    End Sub)
+        ' Searching again from the result tab, as you type, replaces that tab and no other.
+        Harness.UI(Sub()
+                       W.tabAllFiles.SelectedIndex = W.tabAllFiles.TabCount - 2
+                       W.mnuIncrementalSearch.Checked = True
+                   End Sub)
+        FindTests.FindText("needle")
+        Harness.UI(Sub() W.mnuIncrementalSearch.Checked = False)
+        Dim Names As String = Harness.UI(Function() String.Join("|", W.tabAllFiles.TabPages.Cast(Of TabPage).Select(Function(p) p.Text.Trim)))
+        Assert.That(Names, [Is].EqualTo("NoName.Txt|b.txt|Search Result"))
     End Sub
 
     <Test>

@@ -50,6 +50,10 @@ Public Class PanelTests
         Harness.UI(Sub() W.btnFind.PerformButtonClick())
         Assert.That(Harness.UI(Function() W.txtFind_nth.Text), [Is].EqualTo("Not found!"))
         Assert.That(Harness.UI(Function() W.TabDetails.SearchData(0).chkEnabled.Checked), [Is].False)
+        Dim General As RadioButton = Harness.UI(Function() W.TabDetails.SearchData(0).radioSelected)
+        Harness.CallPrivate("SearchCriteria_Enter", General, EventArgs.Empty)
+        Harness.CallPrivate("radio_KeyDown", General, New KeyEventArgs(Keys.Delete))
+        Assert.That(Harness.UI(Function() W.TabDetails.SearchData.Count), [Is].EqualTo(2), "Delete on the general row removes all criteria, as its x does")
         Harness.CallPrivate("btnMultiSearch_Click", W.btnMultiSearchClose, EventArgs.Empty)
     End Sub
 
@@ -90,6 +94,8 @@ Public Class PanelTests
                    End Sub)
         FindTests.FindText("cat")
         Assert.That(Found, [Is].EqualTo(" of 2"), "a token that is no pattern is left out")
+        Harness.UI(Sub() W.UpdateDefinitionGrid("Token: [0-9] ~~ 1", True))
+        Assert.That(Harness.UI(Function() W.gridDefinitions(3, 0).Value), [Is].EqualTo("1"), "a one-character value after a token")
         Harness.UI(Sub() W.UpdateDefinitionGrid("", True))
     End Sub
 
@@ -165,6 +171,10 @@ Public Class PanelTests
                    End Sub)
         Harness.CallPrivate("txtRow_KeyDown", W.txtRow, New KeyEventArgs(Keys.Enter))
         Assert.That(Harness.UI(Function() W.TabDetails.rtbCurrentText.SelectionStart), [Is].EqualTo(4))
+        FindTests.NewTab("")
+        Harness.UI(Sub() W.txtRow.Text = "1")
+        Harness.CallPrivate("txtRow_KeyDown", W.txtRow, New KeyEventArgs(Keys.Enter))
+        Assert.That(Harness.UI(Function() W.TabDetails.rtbCurrentText.SelectionStart), [Is].EqualTo(0), "row 1 of an empty tab")
         Harness.CallPrivate("lblWordWrap_Click", Nothing, EventArgs.Empty)
         Assert.That(Harness.UI(Function() W.lblWordWrap.Text.Trim), [Is].EqualTo("Wrap: On"))
         Harness.CallPrivate("lblWordWrap_Click", Nothing, EventArgs.Empty)
