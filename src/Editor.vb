@@ -163,6 +163,7 @@ Public Class Editor
                     ' lies outside the visible pane.
                     Panel1.Width = CInt(g.MeasureString(nLines, rtbLineNumbers.Font).Width) + SystemInformation.VerticalScrollBarWidth
                     SplitLineNumberAndText.SplitterDistance = CInt(g.MeasureString(nLines, rtbLineNumbers.Font).Width)
+                    g.Dispose()
 
                 End If
 
@@ -182,26 +183,26 @@ Public Class Editor
                     If rtbUserText.SelectionStart < rtbUserText.TextLength Then 'Char code
                         Dim c As String = rtbUserText.Text(rtbUserText.SelectionStart)
                         ' A line feed would not show in a label, so it is written as {#10}.
-                        If Asc(c) = 10 Then
+                        If AscW(c) = 10 Then
                             frmSearch.lblChar.Text = "{#10}"
                         Else
                             frmSearch.lblChar.Text = c
                         End If
                         If frmSearch.GeneralSettings.CharCodeNumericDisplay = SettingsProperties.CharCodeNumericDisplayEnum.Dec Then
-                            frmSearch.lblCharCode.Text = Asc(c) & " (dec)"
+                            frmSearch.lblCharCode.Text = AscW(c) & " (dec)"
                         End If
                         If frmSearch.GeneralSettings.CharCodeNumericDisplay = SettingsProperties.CharCodeNumericDisplayEnum.Hex Then
-                            frmSearch.lblCharCode.Text = Hex(Asc(c)) & " (hex)"
+                            frmSearch.lblCharCode.Text = Hex(AscW(c)) & " (hex)"
                         End If
                         If frmSearch.GeneralSettings.CharCodeNumericDisplay = SettingsProperties.CharCodeNumericDisplayEnum.Oct Then
-                            frmSearch.lblCharCode.Text = Oct(Asc(c)) & " (oct)"
+                            frmSearch.lblCharCode.Text = Oct(AscW(c)) & " (oct)"
                         End If
                         If rtbUserText.SelectionLength > 0 Then
                             frmSearch.lblSelectionLength.Text = "  Sel: " & rtbUserText.SelectionLength
                         End If
                         frmSearch.txtSelectionLength.Text = rtbUserText.SelectionLength
                         frmSearch.lblSelectionLength.Visible = (rtbUserText.SelectionLength > 0)
-                        frmSearch.lblCharCode.ToolTipText = "Character: " & c & vbCrLf & "Code (dec): " & Asc(c) & vbCrLf & "Code (hex): " & Hex(Asc(c)) & vbCrLf & "Code (oct): " & Oct(Asc(c)) & vbCrLf & "Click to toggle numeric representation"
+                        frmSearch.lblCharCode.ToolTipText = "Character: " & c & vbCrLf & "Code (dec): " & AscW(c) & vbCrLf & "Code (hex): " & Hex(AscW(c)) & vbCrLf & "Code (oct): " & Oct(AscW(c)) & vbCrLf & "Click to toggle numeric representation"
                     End If
 
                     If rtbUserText.TextLength > 0 Then

@@ -65,7 +65,7 @@ Public Class frmBatchOverwrite
             With frmSearch.GeneralSettings
                 ' The three flags are stripped and then re-added from the checkboxes, so each
                 ' appears at most once; UCase also upper-cases every other parameter.
-                .BatchParameters = Replace(UCase(.BatchParameters), " /Q", "").Replace(" /B", "").Replace(" /S", "")
+                .BatchParameters = System.Text.RegularExpressions.Regex.Replace(UCase(.BatchParameters), "(^| )/[QBS](?= |$)", "")
 
                 .BackupFileNameFormula = txtBackupFileNameFormula.Text
                 .StatsFileNameFormula = txtStatsFileFormula.Text

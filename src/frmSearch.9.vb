@@ -68,6 +68,8 @@ Partial Public Class frmSearch
             Exit Sub
         End If
         Dim FavoriteName As String = InputBox("Please enter a name (or short description) for this transform favorite.", "uCalc Favorites", Extract(New IO.FileInfo(CurrentCriteriaFile).Name, ".uc"))
+        ' Cancel gives an empty name, and adds no favorite.
+        If FavoriteName = "" Then Exit Sub
         AddFileToTree(NodeFavorites, CurrentCriteriaFile, FavoriteName)
         NodeFavorites.Expand()
         ' Favorites are stored one per line as "name::path", and the whole list is rewritten each
@@ -116,7 +118,7 @@ Partial Public Class frmSearch
         ' Row 0 of SearchData is skipped. Row N gets colour N-1, and the loop stops at whichever
         ' list runs out first. For example, with 22 colours and 5 rows, rows 1 to 4 get colours 0
         ' to 3.
-        For Index As Integer = 1 To Math.Min(GeneralSettings.AutoColorIncrementList.Count - 1, TabDetails.SearchData.Count - 1)
+        For Index As Integer = 1 To Math.Min(GeneralSettings.AutoColorIncrementList.Count, TabDetails.SearchData.Count - 1)
             TabDetails.SearchData(Index).lblColor.BackColor = GeneralSettings.AutoColorIncrementList(Index - 1)
             TabDetails.SearchData(Index).BackColor = GeneralSettings.AutoColorIncrementList(Index - 1)
         Next

@@ -126,7 +126,7 @@ Partial Public Class frmSearch
                 ' When searching files, the limit is the smaller of StopAfter and MaxHitsPerFile,
                 ' where -1 means no limit. For example, StopAfter 100 with MaxHitsPerFile 10 gives
                 ' 10, and StopAfter -1 gives MaxHitsPerFile.
-                If .StopAfter = -1 OrElse .MaxHitsPerFile < .StopAfter Then
+                If .MaxHitsPerFile <> -1 AndAlso (.StopAfter = -1 OrElse .MaxHitsPerFile < .StopAfter) Then
                     PatternSearch = .MaxHitsPerFile
                 End If
             End If
