@@ -1,8 +1,6 @@
 Option Explicit On
 
 Imports System.IO
-Imports galraLix.galraLixDefinitions
-Imports galraLix.galraLix
 
 Partial Public Class frmSearch
     Inherits System.Windows.Forms.Form
