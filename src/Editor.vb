@@ -75,7 +75,7 @@ Public Class Editor
                         ' the clicked text as the match.
                         SelStart = Me.SelectionStart
                         Sellength = Me.SelectionLength
-                        frmSearch.Find(1, 0, 0, 0, 110)
+                        frmSearch.Find(1, 0, 0, 0, uc_Find)
                         Me.SelectionStart = SelStart
                         Me.SelectionLength = Sellength
                     End If

@@ -16,7 +16,7 @@ Partial Public Class frmSearch
 
     Private Sub ucFind(Optional ByVal Start As Integer = 1, _
                        Optional ByVal Limit As Integer = -1, _
-                       Optional ByVal ucFindChoice As Integer = 110)
+                       Optional ByVal ucFindChoice As Integer = uc_Find)
 
         Dim PatternSearch As Integer
 
@@ -24,14 +24,14 @@ Partial Public Class frmSearch
 
             'Create an error free uCalc instance for our search
 
-            TabDetails.uCalcFileThread = uCalcVBNET.uCalc(34, , , 28)
+            TabDetails.uCalcFileThread = uCalcVBNET.uCalc(uc_NewThread, , , uc_SetDefaultThread)
 
             'This is temporary, only for searching file names
             'This will prevent the EY~~ from being needed.
             'Have to set this before reloading definitions.
             'Not for SendTo and INI
 
-            uCalcVBNET.uCalc(1, "EvalSpace: #", CInt(uCalcFMP))
+            uCalcVBNET.uCalc(uc_Define, "EvalSpace: #", uCalcFMP)
 
             'Prepare catch-all and Word Toggle
             Dim WordToggle As String = "Token: [\x00-\xFF] ~~ ~~ # Character catch-all" & vbCrLf
@@ -45,7 +45,7 @@ Partial Public Class frmSearch
             End If
 
             'If syntax highlighting is enabled, then load the uc files
-            If mnu_uCalcPatterns.Checked OrElse ucFindChoice = 119 Then
+            If mnu_uCalcPatterns.Checked OrElse ucFindChoice = uc_FindFilter Then
                 ' This replaces the catch-all and whole-word tokens rather than appending to them.
                 ' A non-empty DefinitionList(-1) then replaces everything, so it wins.
                 WordToggle = "Include: Patterns.uc" & vbCrLf
@@ -59,7 +59,7 @@ Partial Public Class frmSearch
             'Add word toggle last so that syntax highlighting (if enabled) works.
             uCalcVBNET.ucRun("Code", WordToggle)
 
-            uCalcVBNET.uCalc(1, "NewLine: LF")
+            uCalcVBNET.uCalc(uc_Define, "NewLine: LF")
 
             If Not mnu_uCalcPatterns.Checked AndAlso Not MultiSearch Then
                 ucDefine("IgnorePatterns")
@@ -93,7 +93,7 @@ Partial Public Class frmSearch
         End If
 
         'Clear the Find definition
-        uCalcVBNET.uCalc(117)
+        uCalcVBNET.uCalc(uc_FindReset)
         'Define the Find uc definitions
         uCalcVBNET.ucRun("Code", PrepareForSaveSearch(2))
 
@@ -107,18 +107,18 @@ Partial Public Class frmSearch
                 ' text and end text are then sent with 4, 8 and 16.
                 Dim FilterFlags As Integer = 0
                 If .FilterSort Then
-                    FilterFlags = 1
+                    FilterFlags = uc_FindFilterSort
                 End If
                 If .FilterUnique Then
-                    FilterFlags += 2
+                    FilterFlags += uc_FindFilterUnique
                 End If
 
                 'if uniquing, sorting, or inserting text (in this case inserting prefix & suffix text), 
                 'make sure to clear everything before applying
-                uCalcVBNET.uCalc(120, , CInt(FilterFlags))
-                uCalcVBNET.uCalc(120, .FilterSeparator, 4)
-                uCalcVBNET.uCalc(120, .FilterStartText, 8)
-                uCalcVBNET.uCalc(120, .FilterEndText, 16)
+                uCalcVBNET.uCalc(uc_FindSetFilter, , FilterFlags)
+                uCalcVBNET.uCalc(uc_FindSetFilter, .FilterSeparator, uc_FindFilterSeparator)
+                uCalcVBNET.uCalc(uc_FindSetFilter, .FilterStartText, uc_FindFilterStartText)
+                uCalcVBNET.uCalc(uc_FindSetFilter, .FilterEndText, uc_FindFilterEndText)
             End If
 
             'Now, if the global stopafter definition is set to all, we can optimize this.
@@ -131,7 +131,7 @@ Partial Public Class frmSearch
                 End If
             End If
 
-            uCalcVBNET.uCalc(1, "StopAfter: " & PatternSearch)
+            uCalcVBNET.uCalc(uc_Define, "StopAfter: " & PatternSearch)
         End With
 
         ' Row 0 holds the global settings and is not counted. The criteria are empty when no row
@@ -158,10 +158,10 @@ Partial Public Class frmSearch
         ' 0) and 0 otherwise.
         uCalcVBNET.uCalc(ucFindChoice, TabDetails.rtbCurrentText.Text, Start, Limit, CInt(cmbSearchIn.SelectedIndex = 0))
 
-        If ucFindChoice = 118 OrElse ucFindChoice = 119 Then
+        If ucFindChoice = uc_FindReplace OrElse ucFindChoice = uc_FindFilter Then
             'this function does its own highlighting
             TabDetails.rtbCurrentText.Clear()
-            TabDetails.rtbCurrentText.Text = uCalcVBNET.uCalcStr(116, , ucFindChoice)
+            TabDetails.rtbCurrentText.Text = uCalcVBNET.uCalcStr(uc_FindGetText, , ucFindChoice)
         Else
 
             ' Assigning an empty string first makes the box reload the same text, so earlier
@@ -173,7 +173,7 @@ Partial Public Class frmSearch
         End If
 
         TabDetails.IsHighlighted = False
-        TabDetails.OccurenceCount = uCalcVBNET.uCalc(113)
+        TabDetails.OccurenceCount = uCalcVBNET.uCalc(uc_FindGetCount)
 
         ' Replacing the text moves the caret, so the saved selection is restored here.
         TabDetails.rtbCurrentText.SelectionStart = SelectionStart_Backup
@@ -182,14 +182,14 @@ Partial Public Class frmSearch
         'Update the search data
         TabDetails.SearchData(0).Matches = TabDetails.OccurenceCount
         TabDetails.SearchData(0).AllMatches = TabDetails.OccurenceCount
-        TabDetails.SearchData(0).SkippedOver = uCalcVBNET.uCalc(113, , , 1)
+        TabDetails.SearchData(0).SkippedOver = uCalcVBNET.uCalc(uc_FindGetCount, , , 1)
         TabDetails.SearchData(TabDetails.SearchData.Count - 1).txtMatchesFound.Text = "Total: " & TabDetails.OccurenceCount
 
         For PatternSearch = 1 To TabDetails.SearchData.Count - 1
-            TabDetails.SearchData(PatternSearch).Matches = uCalcVBNET.uCalc(113, , PatternSearch)
+            TabDetails.SearchData(PatternSearch).Matches = uCalcVBNET.uCalc(uc_FindGetCount, , PatternSearch)
             TabDetails.SearchData(PatternSearch).AllMatches = TabDetails.OccurenceCount
-            TabDetails.SearchData(PatternSearch).txtMatchesFound.Text = CStr(uCalcVBNET.uCalc(113, , PatternSearch))
-            TabDetails.SearchData(PatternSearch).SkippedOver = uCalcVBNET.uCalc(113, , PatternSearch, 1)
+            TabDetails.SearchData(PatternSearch).txtMatchesFound.Text = CStr(uCalcVBNET.uCalc(uc_FindGetCount, , PatternSearch))
+            TabDetails.SearchData(PatternSearch).SkippedOver = uCalcVBNET.uCalc(uc_FindGetCount, , PatternSearch, 1)
             If TabDetails.SearchData(PatternSearch).SkipOver Then
                 TabDetails.SearchData(PatternSearch).txtMatchesFound.Text = "(" & TabDetails.SearchData(PatternSearch).SkippedOver & ")"
             End If
@@ -240,7 +240,7 @@ Partial Public Class frmSearch
                 UpdateSearchTable(-1)
                 UpdateDefinitionGrid(TabDetails.Definitions, False)
 
-                Find(0, SearchResultsTabDetails.FileSearchResult_LineData(_line).nth, 1, -1, 110)
+                Find(0, SearchResultsTabDetails.FileSearchResult_LineData(_line).nth, 1, -1, uc_Find)
 
                 cmbSearchIn.SelectedIndex = 3
                 TabDetails.MustPerformFullSearch = False
@@ -261,13 +261,13 @@ Partial Public Class frmSearch
 
         FileSearchResultDataPtr.nth = Index
         FileSearchResultDataPtr.FoundFile = FileName
-        ' The result of uCalcVBNET.uCalc(114) is treated as 1-based, and RichTextBox indexes are 0-based. For
+        ' The uc_FindGetStart result is treated as 1-based, and RichTextBox indexes are 0-based. For
         ' example, 1 becomes 0.
-        FoundStartPos = uCalcVBNET.uCalc(114, , Index) - 1
-        NewMatch.Length = uCalcVBNET.uCalc(115, , Index)
+        FoundStartPos = uCalcVBNET.uCalc(uc_FindGetStart, , Index) - 1
+        NewMatch.Length = uCalcVBNET.uCalc(uc_FindGetLength, , Index)
         NewMatch.TabIndex = tabAllFiles.SelectedIndex
 
-        With TabDetails.SearchData(uCalcVBNET.uCalc(112, , Index))
+        With TabDetails.SearchData(uCalcVBNET.uCalc(uc_FindGetIndex, , Index))
             NewMatch.Highlight = .Highlight
             NewMatch.ForeColor = .ForeColor
             NewMatch.BackColor = .BackColor
@@ -354,7 +354,7 @@ Partial Public Class frmSearch
 
         ' ResultLineNumber counts results lines from 1, hence the - 1 for
         ' GetFirstCharIndexFromLine. The final + 1 makes Start a 1-based position, the same as
-        ' Position + uCalcVBNET.uCalc(114) in SearchFile.
+        ' Position + uc_FindGetStart in SearchFile.
         NewMatch.Start = Distance + SearchResultsTabDetails.rtbCurrentText.GetFirstCharIndexFromLine(FileSearchResultDataPtr.ResultLineNumber - 1) + 1
 
         ' The count is incremented first, so HighlightIndividual receives a 1-based match number.
@@ -400,7 +400,7 @@ Partial Public Class frmSearch
     ''' </summary>
     Private Sub SearchFile(ByVal FileName As String)
         'Performs a search on a single file that was found by choose files or workplace dialogs.
-        Static FileSearchType As Integer = 110
+        Static FileSearchType As Integer = uc_Find
         Static SearchByName, SearchByContents As Boolean
 
         Dim PatternSearch, ContentMatches, Position, MatchIndex, ufmpLoc As Integer
@@ -422,9 +422,9 @@ Partial Public Class frmSearch
         If TabDetails.MustPerformFullSearch Then
             ucFind()
             If FindMode = FindModeEnum.Find Then
-                FileSearchType = 110
+                FileSearchType = uc_Find
             Else
-                FileSearchType = 118
+                FileSearchType = uc_FindReplace
             End If
             SearchByContents = FileSearchTabDetails.SearchData(0).SearchFileContents
             SearchByName = FileSearchTabDetails.SearchData(0).SearchFileName
@@ -452,15 +452,15 @@ Partial Public Class frmSearch
         'Searching by Name only
         If SearchByName Then
             uCalcVBNET.uCalc(FileSearchType, FileName)
-            PatternSearch = uCalcVBNET.uCalc(113)
+            PatternSearch = uCalcVBNET.uCalc(uc_FindGetCount)
             ' Got a hit
             If PatternSearch > 0 Then
-                If FileSearchType = 118 Then
+                If FileSearchType = uc_FindReplace Then
                     For MatchIndex = 1 To PatternSearch
                         TotalMatches += 1
                         ' Filter output is the extracted text joined by FilterSeparator. No line
                         ' entries are recorded for it.
-                        SearchResultsTabDetails.rtbCurrentText.AppendText(Mid(FileName, uCalcVBNET.uCalc(114, , MatchIndex), uCalcVBNET.uCalc(115, , MatchIndex)) & TabDetails.SearchData(0).FilterSeparator)
+                        SearchResultsTabDetails.rtbCurrentText.AppendText(Mid(FileName, uCalcVBNET.uCalc(uc_FindGetStart, , MatchIndex), uCalcVBNET.uCalc(uc_FindGetLength, , MatchIndex)) & TabDetails.SearchData(0).FilterSeparator)
                     Next
                 Else
                     FileSearchResultDataPtr = New FileSearchResultDataClass()
@@ -480,11 +480,11 @@ Partial Public Class frmSearch
 
                     For MatchIndex = 1 To PatternSearch
                         Dim NewMatch As New MatchesCacheClass
-                        NewMatch.Start = Position + uCalcVBNET.uCalc(114, , MatchIndex)
-                        NewMatch.Length = uCalcVBNET.uCalc(115, , MatchIndex)
+                        NewMatch.Start = Position + uCalcVBNET.uCalc(uc_FindGetStart, , MatchIndex)
+                        NewMatch.Length = uCalcVBNET.uCalc(uc_FindGetLength, , MatchIndex)
                         NewMatch.TabIndex = tabAllFiles.SelectedIndex
 
-                        With TabDetails.SearchData(uCalcVBNET.uCalc(112, , MatchIndex))
+                        With TabDetails.SearchData(uCalcVBNET.uCalc(uc_FindGetIndex, , MatchIndex))
                             NewMatch.Highlight = .Highlight
                             NewMatch.ForeColor = .ForeColor
                             NewMatch.BackColor = .BackColor
@@ -534,12 +534,12 @@ Partial Public Class frmSearch
 
 
             uCalcVBNET.uCalc(FileSearchType, FileContentNow)
-            ContentMatches = uCalcVBNET.uCalc(113)
+            ContentMatches = uCalcVBNET.uCalc(uc_FindGetCount)
 
             ' Got a hit
             If ContentMatches > 0 Then
-                If FileSearchType = 118 Then
-                    FileContentNow = uCalcVBNET.uCalcStr(116)
+                If FileSearchType = uc_FindReplace Then
+                    FileContentNow = uCalcVBNET.uCalcStr(uc_FindGetText)
                 End If
                 'so when we skip over a file we do not have to read the memory buffer in again
                 TabDetails.rtbCurrentText.Text = FileContentNow.Replace(vbVerticalTab, " ").Replace(vbFormFeed, " ")
@@ -547,9 +547,9 @@ Partial Public Class frmSearch
                 Dim DisplaySearchLine As Boolean = DisplaySearchLineOrNot(FileContentNow)
 
                 For MatchIndex = 1 To ContentMatches
-                    If FileSearchType = 118 Then
+                    If FileSearchType = uc_FindReplace Then
                         TotalMatches += 1
-                        SearchResultsTabDetails.rtbCurrentText.AppendText(Mid(FileContentNow, uCalcVBNET.uCalc(114, , MatchIndex), uCalcVBNET.uCalc(115, , MatchIndex)) & TabDetails.SearchData(0).FilterSeparator)
+                        SearchResultsTabDetails.rtbCurrentText.AppendText(Mid(FileContentNow, uCalcVBNET.uCalc(uc_FindGetStart, , MatchIndex), uCalcVBNET.uCalc(uc_FindGetLength, , MatchIndex)) & TabDetails.SearchData(0).FilterSeparator)
                     Else
                         ' PatternSearch is greater than 0 only after a name hit, in which case the
                         ' file name is already on its own line and is not repeated.

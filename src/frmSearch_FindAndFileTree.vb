@@ -6,10 +6,11 @@ Partial Public Class frmSearch
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' ucFindChoice 110 searches, 118 replaces and 119 filters, as the status texts below show.
+    ''' ucFindChoice uc_Find searches, uc_FindReplace replaces and uc_FindFilter filters, as the status
+    ''' texts below show.
     ''' Direction is -1, 0 or 1 as the buttons pass it.
     ''' </summary>
-    Friend Sub Find(ByVal Direction As Integer, Optional ByVal ToNth As Integer = 0, Optional ByVal Start As Integer = 1, Optional ByVal Limit As Integer = -1, Optional ByVal ucFindChoice As Integer = 110)
+    Friend Sub Find(ByVal Direction As Integer, Optional ByVal ToNth As Integer = 0, Optional ByVal Start As Integer = 1, Optional ByVal Limit As Integer = -1, Optional ByVal ucFindChoice As Integer = uc_Find)
 
         'Save the current selection
         SelectionStart_Backup = TabDetails.rtbCurrentText.SelectionStart
@@ -31,25 +32,25 @@ Partial Public Class frmSearch
 
         If TabDetails.MustPerformFullSearch Then
 
-            If ucFindChoice = 110 Then
+            If ucFindChoice = uc_Find Then
                 btnStatus.Text = "Performing search"
             End If
 
-            If ucFindChoice = 118 Then
+            If ucFindChoice = uc_FindReplace Then
                 btnStatus.Text = "Performing search/replace"
             End If
 
-            If ucFindChoice = 119 Then
+            If ucFindChoice = uc_FindFilter Then
                 btnStatus.Text = "Filtering text"
             End If
 
             If cmbSearchIn.SelectedIndex = 2 Then
-                ' Every open tab is searched with choice 110, whatever ucFindChoice is.
+                ' Every open tab is searched with uc_Find, whatever ucFindChoice is.
                 For I As Integer = 0 To (tabAllFiles.TabCount - 1)
                     tabAllFiles.SelectedIndex = I
                     TabDetails.MustPerformFullSearch = True
                     TabDetails.IsHighlighted = False
-                    ucFind(Start, Limit, 110)
+                    ucFind(Start, Limit, uc_Find)
                 Next
 
 
@@ -70,7 +71,7 @@ Partial Public Class frmSearch
                 'Call this here otherwise tab creation customization will fail where it
                 'retreives formatting info from the definition of this tab
                 'We store SearchResult in this tab
-                uCalcVBNET.uCalc(28, "", FileSearchTabDetails.uCalcFileThread, 0, 0, 0)
+                uCalcVBNET.uCalc(uc_SetDefaultThread, "", FileSearchTabDetails.uCalcFileThread, 0, 0, 0)
 
                 ' During the file loop TabDetails points at the file search settings. It switches
                 ' to the result tab only after the loop.
@@ -147,8 +148,8 @@ Partial Public Class frmSearch
 
             If IsPerformingSearch Then
 
-                ' Choice 119 skips highlighting here and result navigation below.
-                If Not ucFindChoice = 119 Then
+                ' uc_FindFilter skips highlighting here and result navigation below.
+                If Not ucFindChoice = uc_FindFilter Then
                     HighlightResultsIfNecessary()
                 End If
 
@@ -184,7 +185,7 @@ Partial Public Class frmSearch
             TabDetails.rtbCurrentText.Focus()
         End If
 
-        If Not ucFindChoice = 119 Then
+        If Not ucFindChoice = uc_FindFilter Then
             ShowResults(Direction, ToNth, False)
             Show_nth()
         End If
@@ -280,13 +281,13 @@ Partial Public Class frmSearch
     End Sub
 
     Private Sub btnReplaceAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReplaceAll.Click, btnTransform.Click
-        TransformOrFilter("Replace All Result", 118)
+        TransformOrFilter("Replace All Result", uc_FindReplace)
     End Sub
 
     Private Sub btnFilter_Click(sender As System.Object, e As System.EventArgs) Handles btnFilter.Click
         ' FindMode is reset to Replace afterwards, not to its previous value.
         FindMode = FindModeEnum.Filter
-        TransformOrFilter("Filter Result", 119)
+        TransformOrFilter("Filter Result", uc_FindFilter)
         FindMode = FindModeEnum.Replace
     End Sub
 

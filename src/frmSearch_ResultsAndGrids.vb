@@ -27,12 +27,12 @@ Partial Public Class frmSearch
             ' entries beyond those already cached are appended.
             Start = MatchList.Count
         End If
-        For i As Integer = Start To uCalcVBNET.uCalc(113, "", 0, 0, 0, t)  'Save match location
+        For i As Integer = Start To uCalcVBNET.uCalc(uc_FindGetCount, "", 0, 0, 0, t)  'Save match location
             Match = New MatchesCacheClass
-            Match.Start = uCalcVBNET.uCalc(114, "", i, 0, 0, t)
-            Match.Length = uCalcVBNET.uCalc(115, "", i, 0, 0, t)
+            Match.Start = uCalcVBNET.uCalc(uc_FindGetStart, "", i, 0, 0, t)
+            Match.Length = uCalcVBNET.uCalc(uc_FindGetLength, "", i, 0, 0, t)
             Match.TabIndex = tabAllFiles.SelectedIndex
-            With TabDetails.SearchData(uCalcVBNET.uCalc(112, "", i, 0, 0, t))
+            With TabDetails.SearchData(uCalcVBNET.uCalc(uc_FindGetIndex, "", i, 0, 0, t))
                 Match.Highlight = .Highlight
                 If .Highlight Then
                     Match.ForeColor = .ForeColor

@@ -160,7 +160,7 @@ Partial Public Class frmSearch
         If tabAllFiles.TabPages.Count > 0 Then
             TabDetails = tabAllFiles.SelectedTab.Tag
             Me.Text = ProductNameAndVersion & " - " & TabDetails.FileName
-            uCalcVBNET.uCalc(28, "", TabDetails.uCalcFileThread, 0, 0, 0) 'ResetStack
+            uCalcVBNET.uCalc(uc_SetDefaultThread, "", TabDetails.uCalcFileThread, 0, 0, 0) 'ResetStack
             lblCreateNewTab.Left = tabAllFiles.GetTabRect(tabAllFiles.TabCount - 1).Right + 3
             lblTabCurrentX.Left = tabAllFiles.GetTabRect(tabAllFiles.SelectedIndex).Right - lblTabCurrentX.Width - 3
             ' The branches below may change these flags. During a search they are restored so the
@@ -434,7 +434,7 @@ Partial Public Class frmSearch
             End If
 
             If txtFind_nth.Focused Then
-                Find(0, CInt(txtFind_nth.Text), 1, -1, 110)
+                Find(0, CInt(txtFind_nth.Text), 1, -1, uc_Find)
             Else
                 GoToRowCol(sender)
             End If
@@ -503,7 +503,7 @@ Partial Public Class frmSearch
         TabDetails.rtbCurrentText.SelectionLength = 0
         timerIncrementalSearch.Stop()
         IncrementalSearchNext = True
-        Find(1, 0, 1, -1, 110)
+        Find(1, 0, 1, -1, uc_Find)
     End Sub
 
     Private Sub cmbFind_TextChanged(sender As System.Object, e As System.EventArgs) Handles cmbFind.TextChanged, cmbReplace.TextChanged
