@@ -261,7 +261,7 @@ Partial Public Class frmSearch
 
             ' This flag is written only after everything above succeeded, so it is never set when
             ' loading throws.
-            IPC_Accessor.Write(4, True)
+            IPC_Accessor.Write(IPC_IDE_IsPresent, True)
         Catch ex As Exception
             ' Any failure during load reports the error and disposes the form.
             MsgBox(ex.Message)

@@ -424,8 +424,8 @@ Partial Public Class frmSearch
 
     Private Sub txtRow_KeyDown(sender As Object, e As KeyEventArgs) Handles txtRow.KeyDown, txtCol.KeyDown, txtFind_nth.KeyDown, txtPos.KeyDown, txtSelectionLength.KeyDown
         txtFind_nth.ForeColor = DefaultForeColor
-        ' Enter (13) triggers the jump, and the key press is suppressed.
-        If e.KeyValue = 13 Then
+        ' Enter triggers the jump, and the key press is suppressed.
+        If e.KeyValue = Keys.Enter Then
             e.SuppressKeyPress = True
 
             ' This is relative like GoToRowCol. For example, with nth = 4, "-1" becomes 3.

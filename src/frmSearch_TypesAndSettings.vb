@@ -83,21 +83,21 @@ Partial Public Class frmSearch
         ' posted) or 2 (previews are waiting), so pending data is not overwritten. The flag is set
         ' to 1 only after the payload is fully written, so the other side never reads a
         ' half-written payload.
-        If FormLoaded AndAlso Not IsCommandLine AndAlso IPC_Accessor.ReadInt32(0) <> 1 AndAlso IPC_Accessor.ReadInt32(0) <> 2 Then
+        If FormLoaded AndAlso Not IsCommandLine AndAlso IPC_Accessor.ReadInt32(IPC_Status) <> IPC_TransformSent AndAlso IPC_Accessor.ReadInt32(IPC_Status) <> IPC_PreviewSent Then
             IPC_Writer.Seek(0, SeekOrigin.Begin)
             IPC_Writer.Write(PrepareForSaveSearch(0))
-            IPC_Accessor.Write(0, CInt(1))
+            IPC_Accessor.Write(IPC_Status, IPC_TransformSent)
         End If
     End Sub
 
     Private Sub timerShowPreview_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles timerShowPreview.Tick
         ' A flag of 2 means a batch run has posted previews. Clearing it to 0 first lets the batch
         ' side post again.
-        If IPC_Accessor.ReadInt32(0) = 2 Then
-            IPC_Accessor.Write(0, CInt(0))
+        If IPC_Accessor.ReadInt32(IPC_Status) = IPC_PreviewSent Then
+            IPC_Accessor.Write(IPC_Status, IPC_Reset)
             IPC_Writer.Seek(0, SeekOrigin.Begin)
             ' The file count sits at byte offset 8, the third 4-byte integer.
-            Dim NumberOfFiles As Integer = IPC_Accessor.ReadInt32(2 * 4)
+            Dim NumberOfFiles As Integer = IPC_Accessor.ReadInt32(IPC_PreviewCount)
             ' Each file is two strings, the preview text and then the input file name. This order
             ' must match the order the batch side writes them.
             For FileNumber As Integer = 1 To NumberOfFiles
