@@ -199,8 +199,6 @@ Partial Public Class frmSearch
 
                 AllLines.Add("")
 
-                sd = Nothing
-
             Next
 
             AllLines.Add("# End Search")
@@ -408,7 +406,7 @@ Partial Public Class frmSearch
                     ' order. An empty name leaves .Font as it was.
                     Case "FontStyle"
                         If FontNm <> "" Then
-                            Dim FontSt As FontStyle = CInt(CriteriaParamValue)
+                            Dim FontSt As FontStyle = CriteriaParamValue
                             .Font = New Font(FontNm, FontSz, FontSt)
                         End If
 

@@ -405,7 +405,7 @@ Partial Public Class frmSearch
 
         Dim PatternSearch, ContentMatches, Position, MatchIndex, ufmpLoc As Integer
         Dim FileNameNotAppended As Boolean
-        Dim FileSearchResultDataPtr, NewFileSearchResultDataPtr As FileSearchResultDataClass
+        Dim FileSearchResultDataPtr As FileSearchResultDataClass
         Dim FileContentNow As String
         Dim Ext As String
         Dim FileInfoPtr As FileInfo
@@ -439,8 +439,7 @@ Partial Public Class frmSearch
             FileSearchResultDataPtr.FoundFile = FileName
             FileSearchResultDataPtr.nth = 1
             FileSearchResultDataPtr.LineNumber = -1
-            NewFileSearchResultDataPtr = FileSearchResultDataPtr
-            SearchResultsTabDetails.FileSearchResult_LineData.Add(NewFileSearchResultDataPtr)
+            SearchResultsTabDetails.FileSearchResult_LineData.Add(FileSearchResultDataPtr)
             AddFileToTree(NodeFilesFound, FileName, "")
             SearchResultsTabDetails.rtbCurrentText.AppendText(FileName & vbLf)
 
@@ -467,13 +466,12 @@ Partial Public Class frmSearch
                     FileSearchResultDataPtr.FoundFile = FileName
                     FileSearchResultDataPtr.nth = 1
                     FileSearchResultDataPtr.LineNumber = -1
-                    NewFileSearchResultDataPtr = FileSearchResultDataPtr
 
-                    If TotalMatches > 0 Then NewFileSearchResultDataPtr.ResultLineNumber = SearchResultsTabDetails.FileSearchResultData(TotalMatches - 1).ResultLineNumber
+                    If TotalMatches > 0 Then FileSearchResultDataPtr.ResultLineNumber = SearchResultsTabDetails.FileSearchResultData(TotalMatches - 1).ResultLineNumber
 
                     If FileNameNotAppended Then
                         FileSearchResultDataPtr.ResultLineNumber += 1
-                        SearchResultsTabDetails.FileSearchResult_LineData.Add(NewFileSearchResultDataPtr)
+                        SearchResultsTabDetails.FileSearchResult_LineData.Add(FileSearchResultDataPtr)
                         AddFileToTree(NodeFilesFound, FileName, "")
                         SearchResultsTabDetails.rtbCurrentText.AppendText(FileName & vbLf)
                     End If
@@ -497,7 +495,7 @@ Partial Public Class frmSearch
                         TotalMatches += 1
                         lblTotalFound.Text = TotalMatches.ToString
                         HighlightIndividual(TotalMatches)
-                        SearchResultsTabDetails.FileSearchResultData.Add(NewFileSearchResultDataPtr)
+                        SearchResultsTabDetails.FileSearchResultData.Add(FileSearchResultDataPtr)
                     Next
                 End If
             End If

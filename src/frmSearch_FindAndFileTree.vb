@@ -525,7 +525,7 @@ Partial Public Class frmSearch
 
     Private Sub trvFileList_AfterCheck(sender As Object, e As System.Windows.Forms.TreeViewEventArgs) Handles trvFileList.AfterCheck
         Static DontCheckChildren As Boolean
-        Dim ChildNode As Object
+        Dim ChildNode As TreeNode
         Dim Node As TreeNode = e.Node
 
         If DontCheckChildren Then Exit Sub
@@ -539,12 +539,12 @@ Partial Public Class frmSearch
             For Each ChildNode In Node.Nodes
                 ' Setting Checked here raises AfterCheck again for each child, so a check cascades
                 ' through the whole loaded subtree, not just one level.
-                DirectCast(ChildNode, TreeNode).Checked = True
+                ChildNode.Checked = True
             Next
         Else
             'Uncheck all children.
             For Each ChildNode In e.Node.Nodes
-                DirectCast(ChildNode, TreeNode).Checked = False
+                ChildNode.Checked = False
             Next
             ' The flag blocks the re-raised AfterCheck while parents are unchecked. Without it,
             ' unchecking a parent would also uncheck all of that parent's other children.

@@ -64,7 +64,6 @@ Partial Public Class frmSearch
         ' initial handle of 0.
         Dim ThreadHandle As Integer
         Dim ScriptLanguageName As String = ""
-        Dim o As String = ""
 
         e = ""
         Dim FileSetup As String = File.ReadAllText(FileTypesDetails.FileName)
@@ -128,10 +127,7 @@ Partial Public Class frmSearch
 
         Dim t As Integer = 0
         Dim m As Integer = 0
-        Dim o As Integer = 0
-        Dim iStartTime As Double
         Dim FileName As String = ""
-        Dim SelectedIndex As Integer = 0
         Dim DirectoryName As String
 
         Try
@@ -159,7 +155,6 @@ Partial Public Class frmSearch
             RunSetup(SetupFile, t)
 
             uCalcFMP = ucNewThread()
-            iStartTime = Microsoft.VisualBasic.Timer()
 
             SetLibCallbacks(uCalcFMP)
 

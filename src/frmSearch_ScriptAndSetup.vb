@@ -7,14 +7,11 @@ Partial Public Class frmSearch
         uCalcVBNET.ucReturnStr(Expr, Format(Now(), ucArgStr(Expr, 1)))
     End Sub
     Private Sub Transform(ByVal Expr As Integer)
-        Dim SearchExpr As String
         Dim TransformExpr As String
 
         Dim Highlight As Integer
         Dim Transformation As Integer
         Dim ErrorString As String
-        Dim TC As Integer
-        Dim MappedErrorString As String
         Transformation = ucArgLng(Expr, 2)
         Highlight = ucArgLng(Expr, 3)
 
@@ -58,7 +55,6 @@ Partial Public Class frmSearch
     Public Sub DoSet(ByVal Expr As Integer)
         Dim BC As New Object
 
-        Dim InitializeFrom As String
         Dim Initialization As New System.EventArgs
 
         Dim Condition As Integer
@@ -71,8 +67,6 @@ Partial Public Class frmSearch
 
         Correct = Condition <> 0
 
-        Dim CorrectInitialized As Boolean = Correct
-
         Value = ucArgStr(Expr, 3)
         what = ucArgStr(Expr, 1)
         Select Case what
@@ -84,31 +78,31 @@ Partial Public Class frmSearch
                 End If
 
             Case "SharedSearch"
-                btnCommonSearch.Checked = CorrectInitialized
+                btnCommonSearch.Checked = Correct
 
             Case "ShowDefinitions"
-                splitCriteriaAndDefinitions.Panel2Collapsed = Not CorrectInitialized
+                splitCriteriaAndDefinitions.Panel2Collapsed = Not Correct
 
             Case "ShowFiles"
-                btnFileListToggle.Checked = CorrectInitialized
+                btnFileListToggle.Checked = Correct
 
             Case "ShowProperties"
-                btnProperties.Checked = CorrectInitialized
+                btnProperties.Checked = Correct
 
             Case "HighlightResults"
-                mnuHighlightResults.Checked = CorrectInitialized
+                mnuHighlightResults.Checked = Correct
 
             Case "SearchAsYouType"
-                mnuIncrementalSearch.Checked = CorrectInitialized
+                mnuIncrementalSearch.Checked = Correct
 
             Case "CaseSensitive"
-                mnuCaseSensitive.Checked = CorrectInitialized
+                mnuCaseSensitive.Checked = Correct
 
             Case "WholeWord"
-                mnuWholeWord.Checked = CorrectInitialized
+                mnuWholeWord.Checked = Correct
 
             Case "uCalcPatterns"
-                mnu_uCalcPatterns.Checked = CorrectInitialized
+                mnu_uCalcPatterns.Checked = Correct
 
             Case "ClickFind"
                 btnFind_ButtonClick(BC, Initialization)
@@ -144,7 +138,7 @@ Partial Public Class frmSearch
                 Find(0, -1, 1, -1, uc_Find)
 
             Case "FindWrap"
-                chkFindWrap.Checked = CorrectInitialized
+                chkFindWrap.Checked = Correct
 
             Case "NewFile"
                 CreateNewTab("", "")
@@ -174,10 +168,10 @@ Partial Public Class frmSearch
                 TabDetails.rtbCurrentText.Rtf = Value
 
             Case "WordWrap"
-                TabDetails.rtbCurrentText.WordWrap = CorrectInitialized
+                TabDetails.rtbCurrentText.WordWrap = Correct
 
             Case "ShowLineNumber"
-                TabDetails.Settings.ShowLineNumbers = Not CorrectInitialized
+                TabDetails.Settings.ShowLineNumbers = Not Correct
                 lblLineNumbers_Click(BC, Initialization)
 
             Case "ClearecentFiles"
@@ -280,7 +274,6 @@ Partial Public Class frmSearch
 
     Public Sub RunSetup(ByVal FileName As String, ByRef SelectedTab As Integer)
         Dim SetupText As String
-        Dim iLine As Integer
         Dim SetupLine As String = ""
         Dim Value As String = ""
         Dim InRecentFiles As Boolean
@@ -294,8 +287,6 @@ Partial Public Class frmSearch
         End If
 
         SetupText = File.ReadAllText(FileName)
-
-        Dim Path_Index As Integer
 
         For Each SetupLine In SetupText.Split({vbCrLf}, StringSplitOptions.None)
             If InRecentFiles Then

@@ -240,7 +240,7 @@ Partial Public Class frmSearch
         If sender Is lblTabHoverX Then
             TabHoverX = False
         End If
-        CType(sender, Label).BorderStyle = BorderStyle.None
+        Lbl.BorderStyle = BorderStyle.None
     End Sub
 
     Private Sub timerTabX_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles timerTabX.Tick
@@ -419,7 +419,6 @@ Partial Public Class frmSearch
         End If
         rtb.SelectionLength = CInt(txtSelectionLength.Text)
         rtb.Focus()
-        rtb = Nothing
     End Sub
 
     Private Sub txtRow_KeyDown(sender As Object, e As KeyEventArgs) Handles txtRow.KeyDown, txtCol.KeyDown, txtFind_nth.KeyDown, txtPos.KeyDown, txtSelectionLength.KeyDown
@@ -499,7 +498,6 @@ Partial Public Class frmSearch
     ''' Each keystroke restarts the timer, so the search runs once, after typing pauses.
     ''' </summary>
     Private Sub timerIncrementalSearch_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles timerIncrementalSearch.Tick
-        Dim CursorPosition As Integer = cmbFind.SelectionStart
         TabDetails.rtbCurrentText.SelectionLength = 0
         timerIncrementalSearch.Stop()
         IncrementalSearchNext = True
