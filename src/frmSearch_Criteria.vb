@@ -10,8 +10,8 @@ Partial Public Class frmSearch
     ''' </summary>
     Private Function PrepareForSaveSearch(Optional ByVal Selection As Long = 0) As String
 
-        Dim ParsePassArr As New List(Of String)
-        Dim ColnPass As New List(Of String)
+        Dim GeneralLines As New List(Of String)
+        Dim CriterionLines As New List(Of String)
         Dim AllLines As New List(Of String)
 
         With TabDetails.SearchData(0)
@@ -47,116 +47,116 @@ Partial Public Class frmSearch
 
             AllLines.AddRange({"", "# Search Criteria", ""})
 
-            For TabIndex As Integer = 0 To TabDetails.SearchData.Count - 1
+            For CriteriaIndex As Integer = 0 To TabDetails.SearchData.Count - 1
 
-                ColnPass.Clear()
-                Dim sd As SearchDataDetails = TabDetails.SearchData(TabIndex)
+                CriterionLines.Clear()
+                Dim sd As SearchDataDetails = TabDetails.SearchData(CriteriaIndex)
 
-                ' A last tab with no find text is the empty slot for a new criterion and is not
+                ' A last row with no find text is the empty slot for a new criterion and is not
                 ' saved.
-                If TabIndex = TabDetails.SearchData.Count - 1 AndAlso sd.rtbFind.Text = "" Then
+                If CriteriaIndex = TabDetails.SearchData.Count - 1 AndAlso sd.rtbFind.Text = "" Then
                     Exit For
                 End If
 
-                ColnPass.Add("Criteria: " & TabIndex)
-                ColnPass.Add("Enabled: " & sd.chkEnabled.Checked)
-                ColnPass.Add("Exclude: " & sd.Exclude)
-                ColnPass.Add("Comment: " & sd.Comment)
-                ColnPass.Add("Selected: " & sd.radioSelected.Checked)
+                CriterionLines.Add("Criteria: " & CriteriaIndex)
+                CriterionLines.Add("Enabled: " & sd.chkEnabled.Checked)
+                CriterionLines.Add("Exclude: " & sd.Exclude)
+                CriterionLines.Add("Comment: " & sd.Comment)
+                CriterionLines.Add("Selected: " & sd.radioSelected.Checked)
 
-                ColnPass.Add("Highlight: " & sd.Highlight)
+                CriterionLines.Add("Highlight: " & sd.Highlight)
 
                 If sd.ForeColor.IsKnownColor Then
 
-                    ColnPass.Add("ForeColor: " & [Enum].GetName(GetType(KnownColor), sd.ForeColor.ToKnownColor))
+                    CriterionLines.Add("ForeColor: " & [Enum].GetName(GetType(KnownColor), sd.ForeColor.ToKnownColor))
 
                 Else
 
-                    ColnPass.Add("ForeColor: " & sd.ForeColor.ToArgb)
+                    CriterionLines.Add("ForeColor: " & sd.ForeColor.ToArgb)
 
                 End If
 
                 If sd.BackColor.IsKnownColor Then
 
-                    ColnPass.Add("BackColor: " & [Enum].GetName(GetType(KnownColor), sd.BackColor.ToKnownColor))
+                    CriterionLines.Add("BackColor: " & [Enum].GetName(GetType(KnownColor), sd.BackColor.ToKnownColor))
 
                 Else
 
-                    ColnPass.Add("BackColor: " & sd.BackColor.ToArgb)
+                    CriterionLines.Add("BackColor: " & sd.BackColor.ToArgb)
 
                 End If
 
                 If sd.Font Is Nothing Then
-                    ColnPass.Add("FontName: ")
-                    ColnPass.Add("FontSize: ")
-                    ColnPass.Add("FontStyle: ")
+                    CriterionLines.Add("FontName: ")
+                    CriterionLines.Add("FontSize: ")
+                    CriterionLines.Add("FontStyle: ")
                 Else
 
-                    ColnPass.Add("FontName: " & sd.Font.Name)
-                    ColnPass.Add("FontSize: " & sd.Font.Size)
+                    CriterionLines.Add("FontName: " & sd.Font.Name)
+                    CriterionLines.Add("FontSize: " & sd.Font.Size)
                     ' The style is written as its numeric value, which the loader reads back
                     ' through CriteriaParamValue.
-                    ColnPass.Add("FontStyle: " & sd.Font.Style)
+                    CriterionLines.Add("FontStyle: " & sd.Font.Style)
 
                 End If
 
-                ColnPass.Add("CaseSensitive: " & sd.CaseSensitive)
+                CriterionLines.Add("CaseSensitive: " & sd.CaseSensitive)
 
-                ColnPass.Add("FilterEndText: " & sd.FilterEndText)
-                ColnPass.Add("FilterSeparator: " & sd.FilterSeparator)
-                ColnPass.Add("FilterSort: " & sd.FilterSort)
-                ColnPass.Add("FilterStartText: " & sd.FilterStartText)
-                ColnPass.Add("FilterUnique: " & sd.FilterUnique)
+                CriterionLines.Add("FilterEndText: " & sd.FilterEndText)
+                CriterionLines.Add("FilterSeparator: " & sd.FilterSeparator)
+                CriterionLines.Add("FilterSort: " & sd.FilterSort)
+                CriterionLines.Add("FilterStartText: " & sd.FilterStartText)
+                CriterionLines.Add("FilterUnique: " & sd.FilterUnique)
 
-                ColnPass.Add("Min: " & sd.Min)
-                ColnPass.Add("Max: " & sd.Max)
-                ColnPass.Add("MinSoft: " & sd.MinSoft)
-                ColnPass.Add("MaxSoft: " & sd.MaxSoft)
+                CriterionLines.Add("Min: " & sd.Min)
+                CriterionLines.Add("Max: " & sd.Max)
+                CriterionLines.Add("MinSoft: " & sd.MinSoft)
+                CriterionLines.Add("MaxSoft: " & sd.MaxSoft)
 
-                ColnPass.Add("StartAfter: " & sd.StartAfter)
-                ColnPass.Add("StopAfter: " & sd.StopAfter)
-                ColnPass.Add("SkipOver: " & sd.SkipOver)
+                CriterionLines.Add("StartAfter: " & sd.StartAfter)
+                CriterionLines.Add("StopAfter: " & sd.StopAfter)
+                CriterionLines.Add("SkipOver: " & sd.SkipOver)
 
-                ColnPass.Add("ParentChild: " & sd.ParentChild)
-                ColnPass.Add("Pass: " & sd.Pass)
-                ColnPass.Add("PassOnce: " & sd.PassOnce)
-                ColnPass.Add("Precedence: " & sd.Precedence)
-                ColnPass.Add("RightToLeft: " & sd.RightToLeft)
+                CriterionLines.Add("ParentChild: " & sd.ParentChild)
+                CriterionLines.Add("Pass: " & sd.Pass)
+                CriterionLines.Add("PassOnce: " & sd.PassOnce)
+                CriterionLines.Add("Precedence: " & sd.Precedence)
+                CriterionLines.Add("RightToLeft: " & sd.RightToLeft)
 
-                If TabIndex = 0 Then
+                If CriteriaIndex = 0 Then
 
-                    For Each Line As String In ColnPass
+                    For Each Line As String In CriterionLines
 
-                        ParsePassArr.Add(Line)
+                        GeneralLines.Add(Line)
 
                     Next
 
                 Else
 
                     If sd.rtbFind.Lines.Count > 0 Then
-                        ColnPass.Add("Find: " & sd.rtbFind.Lines(0))
+                        CriterionLines.Add("Find: " & sd.rtbFind.Lines(0))
                     Else
-                        ColnPass.Add("Find: ")
+                        CriterionLines.Add("Find: ")
                     End If
 
                     For iLine As Integer = 1 To sd.rtbFind.Lines.Count - 1
 
                         ' The six-space indent marks a continuation line, and the loader strips
                         ' exactly six characters.
-                        ColnPass.Add("      " & sd.rtbFind.Lines(iLine))
+                        CriterionLines.Add("      " & sd.rtbFind.Lines(iLine))
 
                     Next
 
                     If sd.rtbReplace.Lines.Count > 0 Then
-                        ColnPass.Add("Replace: " & sd.rtbReplace.Lines(0))
+                        CriterionLines.Add("Replace: " & sd.rtbReplace.Lines(0))
                     Else
-                        ColnPass.Add("Replace: ")
+                        CriterionLines.Add("Replace: ")
                     End If
 
                     For iLine As Integer = 1 To sd.rtbReplace.Lines.Count - 1
 
                         ' The nine-space indent matches the loader's Mid(ln, 10).
-                        ColnPass.Add("         " & sd.rtbReplace.Lines(iLine))
+                        CriterionLines.Add("         " & sd.rtbReplace.Lines(iLine))
 
                     Next
 
@@ -166,22 +166,22 @@ Partial Public Class frmSearch
                 ' without its settings or its Find and Replace text.
                 If sd.Pass > 0 Then
 
-                    AllLines.AddRange({"Criteria: " & TabIndex, "Comment: " & sd.Comment, "Pass: " & sd.Pass})
+                    AllLines.AddRange({"Criteria: " & CriteriaIndex, "Comment: " & sd.Comment, "Pass: " & sd.Pass})
 
                 Else
 
-                    For iLine As Integer = 0 To ParsePassArr.Count - 1
+                    For iLine As Integer = 0 To GeneralLines.Count - 1
 
-                        ' Tab 0 holds the defaults, so another tab writes a line only if it
-                        ' differs from tab 0 and has at least one character after ": ". For
+                        ' Row 0 holds the defaults, so another row writes a line only if it
+                        ' differs from row 0 and has at least one character after ": ". For
                         ' example, "Min: 5" has its colon at 4 of 6 and passes, while "Comment: "
-                        ' fails. If tab 0 is disabled, every tab writes its Enabled line. The
-                        ' comparison goes by position, so ColnPass and ParsePassArr must be built
-                        ' in the same order.
-                        If TabIndex = 0 OrElse ((ParsePassArr(iLine) <> ColnPass(iLine) AndAlso _
-                        InStr(ColnPass(iLine), ":") < Len(ColnPass(iLine)) - 1) OrElse ParsePassArr(iLine) = "Enabled: False") Then
+                        ' fails. If row 0 is disabled, every row writes its Enabled line. The
+                        ' comparison goes by position, so CriterionLines and GeneralLines must be
+                        ' built in the same order.
+                        If CriteriaIndex = 0 OrElse ((GeneralLines(iLine) <> CriterionLines(iLine) AndAlso _
+                        InStr(CriterionLines(iLine), ":") < Len(CriterionLines(iLine)) - 1) OrElse GeneralLines(iLine) = "Enabled: False") Then
 
-                            AllLines.Add(ColnPass(iLine))
+                            AllLines.Add(CriterionLines(iLine))
 
                         End If
 
@@ -189,9 +189,9 @@ Partial Public Class frmSearch
 
                     ' Lines past the defaults' count, the Find and Replace text, are always
                     ' written.
-                    For iLine As Integer = ParsePassArr.Count To ColnPass.Count - 1
+                    For iLine As Integer = GeneralLines.Count To CriterionLines.Count - 1
 
-                        AllLines.Add(ColnPass(iLine))
+                        AllLines.Add(CriterionLines(iLine))
 
                     Next
 
@@ -288,18 +288,18 @@ Partial Public Class frmSearch
 
     End Sub
 
-    Private Sub CopySearchData(ByVal FromTabIndex As Integer, ByVal ToTabIndex As Integer)
+    Private Sub CopySearchData(ByVal FromIndex As Integer, ByVal ToIndex As Integer)
 
-        CopySearchData(TabDetails.SearchData(FromTabIndex), TabDetails.SearchData(ToTabIndex))
+        CopySearchData(TabDetails.SearchData(FromIndex), TabDetails.SearchData(ToIndex))
 
-        ' Copying from the defaults tab blanks the comment, so new criteria do not inherit it.
-        If FromTabIndex = 0 Then _
-        TabDetails.SearchData(ToTabIndex).Comment_ = ""
+        ' Copying from the defaults row blanks the comment, so new criteria do not inherit it.
+        If FromIndex = 0 Then _
+        TabDetails.SearchData(ToIndex).Comment_ = ""
 
     End Sub
 
     ''' <summary>
-    ''' Parses criteria file text into the tabs. With SkipForm, no tab controls are added, and the
+    ''' Parses criteria file text into the rows. With SkipForm, no row controls are added, and the
     ''' selection and definitions are not applied.
     ''' </summary>
     Private Sub PrepareForOpenSearch(ByVal Def As String, Optional ByVal SkipForm As Boolean = False)
@@ -345,7 +345,7 @@ Partial Public Class frmSearch
                         If CriteriaIndex > 0 _
                         Then
 
-                            ' A new criterion starts as a copy of tab 0 before its own keys
+                            ' A new criterion starts as a copy of row 0 before its own keys
                             ' override it. This restores the values the save left out because they
                             ' equal the defaults.
                             TabDetails.SearchData.Add(New SearchDataDetails)
@@ -364,7 +364,7 @@ Partial Public Class frmSearch
                             FindMode = newFindMode
                         End If
 
-                    ' The last criterion marked Selected wins. Tab 0 is not reselected after
+                    ' The last criterion marked Selected wins. Row 0 is not reselected after
                     ' loading, because iFind must be above 0.
                     Case "Selected" : If CBool(ValTxt) Then iFind = CriteriaIndex
                     Case "Highlight"
@@ -485,7 +485,7 @@ Partial Public Class frmSearch
         Next
 
         If SkipForm = False Then
-            ' The spare tab after the last criterion takes the defaults from tab 0.
+            ' The spare row after the last criterion takes the defaults from row 0.
             CopySearchData(0, CriteriaIndex)
             If iFind > 0 Then _
             TabDetails.SearchData(iFind).radioSelected.Checked = True
@@ -559,9 +559,9 @@ Partial Public Class frmSearch
     Private Function Extract(ByVal MainText As String, _
                                 ByVal Delimiter As String) As String
 
-        Dim intSpace As Integer = InStr(MainText, Delimiter)
-        If intSpace > 0 Then
-            Extract = Microsoft.VisualBasic.Left(MainText, intSpace - 1)
+        Dim DelimiterPosition As Integer = InStr(MainText, Delimiter)
+        If DelimiterPosition > 0 Then
+            Extract = Microsoft.VisualBasic.Left(MainText, DelimiterPosition - 1)
         Else
             Extract = MainText
         End If
@@ -575,9 +575,9 @@ Partial Public Class frmSearch
     Private Function Remain(ByVal MainText As String, _
                                 ByVal Delimiter As String) As String
 
-        Dim intSpace As Integer = InStr(MainText, Delimiter)
-        If intSpace > 0 Then
-            Remain = Mid(MainText, intSpace + Len(Delimiter))
+        Dim DelimiterPosition As Integer = InStr(MainText, Delimiter)
+        If DelimiterPosition > 0 Then
+            Remain = Mid(MainText, DelimiterPosition + Len(Delimiter))
         Else
             Remain = ""
         End If

@@ -212,13 +212,13 @@ Partial Public Class frmSearch
 
         'Declaring variables.
         Dim rtbPtr As RichTextBox
-        Dim _line As Integer
+        Dim ResultLine As Integer
 
         'Convert the sender to a rich text box
         rtbPtr = DirectCast(sender, RichTextBox)
 
         'Get the line number for the double-click event
-        _line = rtbPtr.GetLineFromCharIndex(rtbPtr.SelectionStart)
+        ResultLine = rtbPtr.GetLineFromCharIndex(rtbPtr.SelectionStart)
 
         ' The results tab is kept here because, after CreateNewTab, TabDetails is used as the
         ' newly opened file's tab.
@@ -226,10 +226,10 @@ Partial Public Class frmSearch
 
         'get the nth and which file to highlight, display the file in a new window and highlight all the files at that line.
 
-        If _line <= SearchResultsTabDetails.FileSearchResult_LineData.Count - 1 Then
-            Dim ff As New FileInfo(SearchResultsTabDetails.FileSearchResult_LineData(_line).FoundFile)
-            If ff.Exists Then
-                CreateNewTab(ff.FullName, "")
+        If ResultLine <= SearchResultsTabDetails.FileSearchResult_LineData.Count - 1 Then
+            Dim FoundFile As New FileInfo(SearchResultsTabDetails.FileSearchResult_LineData(ResultLine).FoundFile)
+            If FoundFile.Exists Then
+                CreateNewTab(FoundFile.FullName, "")
                 cmbSearchIn.SelectedIndex = 1
 
                 ' The new tab shares the results tab's SearchData and uCalc handle, so Find runs
@@ -240,7 +240,7 @@ Partial Public Class frmSearch
                 UpdateSearchTable(-1)
                 UpdateDefinitionGrid(TabDetails.Definitions, False)
 
-                Find(0, SearchResultsTabDetails.FileSearchResult_LineData(_line).nth, 1, -1, uc_Find)
+                Find(0, SearchResultsTabDetails.FileSearchResult_LineData(ResultLine).nth, 1, -1, uc_Find)
 
                 cmbSearchIn.SelectedIndex = 3
                 TabDetails.MustPerformFullSearch = False
@@ -403,7 +403,7 @@ Partial Public Class frmSearch
         Static FileSearchType As Integer = uc_Find
         Static SearchByName, SearchByContents As Boolean
 
-        Dim PatternSearch, ContentMatches, Position, MatchIndex, ufmpLoc As Integer
+        Dim PatternSearch, ContentMatches, Position, MatchIndex, uCalcExpressionHandle As Integer
         Dim FileNameNotAppended As Boolean
         Dim FileSearchResultDataPtr As FileSearchResultDataClass
         Dim FileContentNow As String
@@ -514,18 +514,18 @@ Partial Public Class frmSearch
                     If Not .Initialized Then
                         FileTypeSetup(FileTypes(Ext), False)
                     End If
-                    ufmpLoc = .ExpressionHandle
+                    uCalcExpressionHandle = .ExpressionHandle
                     ' A handle of 0 means this type has no expression, and the raw file is read
                     ' below instead.
-                    If ufmpLoc <> 0 Then
+                    If uCalcExpressionHandle <> 0 Then
                         uCalcVBNET.ucSetVariableValueStr(FileNameVariable, FileName)
-                        FileContentNow = uCalcVBNET.ucEvaluateStr(ufmpLoc)
+                        FileContentNow = uCalcVBNET.ucEvaluateStr(uCalcExpressionHandle)
                     End If
                 End With
 
             End If
 
-            If ufmpLoc = 0 Then
+            If uCalcExpressionHandle = 0 Then
                 'it is a regular file!
                 FileContentNow = File.ReadAllText(FileName).Replace(vbCrLf, vbLf)
             End If
@@ -572,7 +572,7 @@ Partial Public Class frmSearch
     ''' </summary>
     Private Sub SearchFilesInPCNode(ByVal Node As TreeNode, ByVal FilesToInclude() As String, ByVal FilesToExclude() As String)
 
-        Dim PatternSearch As String
+        Dim Mask As String
         Dim DirInfoPtr As DirectoryInfo
         Dim SearchOptionDef As SearchOption
         Dim Filter As IEnumerable(Of String)
@@ -584,10 +584,10 @@ Partial Public Class frmSearch
         ' are overwritten for every drive.
         If TypeOf Node.Tag Is String AndAlso DirectCast(Node.Tag, String) = "Fixed" Then
             'For the My Computer node. (special case for detecting drives..)
-            For Each _node As TreeNode In Node.Nodes
-                If _node.Checked Then
-                    NodeTempFolder.Name = New FileInfo(_node.Name).DirectoryName
-                    NodeTempFolder.Nodes(0).Name = _node.Name
+            For Each ChildNode As TreeNode In Node.Nodes
+                If ChildNode.Checked Then
+                    NodeTempFolder.Name = New FileInfo(ChildNode.Name).DirectoryName
+                    NodeTempFolder.Nodes(0).Name = ChildNode.Name
                     SearchFilesInPCNode(NodeTempFolder, FilesToInclude, FilesToExclude)
                 End If
             Next
@@ -605,18 +605,18 @@ Partial Public Class frmSearch
 
             ' Excluded files are collected first as full paths so that each included file can be
             ' compared against them.
-            For Each PatternSearch In FilesToExclude
-                Filter = From file In DirInfoPtr.EnumerateFiles(PatternSearch.Trim, SearchOptionDef) _
+            For Each Mask In FilesToExclude
+                Filter = From file In DirInfoPtr.EnumerateFiles(Mask.Trim, SearchOptionDef) _
                          Select file.FullName
                 FilterList.AddRange(Filter)
             Next
 
-            For Each PatternSearch In FilesToInclude
+            For Each Mask In FilesToInclude
                 ' This query is deferred, so the folders are only enumerated in the For Each
                 ' below. That is why access errors from EnumerateFiles surface inside the Try
                 ' there. FileFilter.Contains further down enumerates the folder again on every
                 ' call.
-                FileFilter = From file In DirInfoPtr.EnumerateFiles(PatternSearch.Trim, SearchOptionDef) _
+                FileFilter = From file In DirInfoPtr.EnumerateFiles(Mask.Trim, SearchOptionDef) _
                              Where TabDetails.SearchData(0).Match(file.FullName) _
                              Select file.FullName
 
@@ -634,7 +634,7 @@ Partial Public Class frmSearch
                         Node.Checked = False
                         Node.Collapse()
                         Node.Expand()
-                        SearchFilesInPCNode(Node, New String() {PatternSearch}, FilesToExclude)
+                        SearchFilesInPCNode(Node, New String() {Mask}, FilesToExclude)
                         Node.Checked = True
                     End Try
 
@@ -647,7 +647,7 @@ Partial Public Class frmSearch
                             ' entered only if checked.
                             If SubNode.Nodes(0).Text <> ".PlaceHolder." OrElse SubNode.Checked Then
                                 'When we expand the node tree. (Unexpanded nodes have one child of ".placeholder."
-                                SearchFilesInPCNode(SubNode, New String() {PatternSearch}, FilesToExclude)
+                                SearchFilesInPCNode(SubNode, New String() {Mask}, FilesToExclude)
                                 Continue For
                             Else
                                 'Unexpanded and unchecked node, skip it

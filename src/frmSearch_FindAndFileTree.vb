@@ -458,13 +458,13 @@ Partial Public Class frmSearch
                 ' For a path below the drive root, the drive's children are replaced by an
                 ' up-one-level entry and a single node for the path itself.
                 If txtPath.Text <> LocalDrive.Name Then
-                    Dim ss As New DirectoryInfo(txtPath.Text)
+                    Dim PathInfo As New DirectoryInfo(txtPath.Text)
                     LocalDrive.Nodes.Clear()
 
                     'Add [Up One Level]
-                    LocalDrive.Nodes.Add("UpOneLevel", "[Up one level] (" & ss.Parent.FullName & ")", 3, 3).Tag = "UpOneLevel"
+                    LocalDrive.Nodes.Add("UpOneLevel", "[Up one level] (" & PathInfo.Parent.FullName & ")", 3, 3).Tag = "UpOneLevel"
 
-                    trvFileList.SelectedNode = LocalDrive.Nodes.Add(ss.FullName, New DirectoryInfo(txtPath.Text).Name)
+                    trvFileList.SelectedNode = LocalDrive.Nodes.Add(PathInfo.FullName, New DirectoryInfo(txtPath.Text).Name)
                     trvFileList.SelectedNode.Nodes.Add(".PlaceHolder.")
                 End If
 

@@ -15,7 +15,7 @@ Partial Public Class frmSearch
     Dim IndentationLevel As Integer
 
     Private Sub SetLibCallbacks(ByVal t As Integer)
-        Dim e As Integer
+        Dim ActiveLibrary As Integer
         ' Static keeps each delegate created once and still referenced after this sub returns,
         ' since the library calls back into them later.
         Static d_UnpackFile As ucFunctionDelegate = AddressOf UnpackFile_uc
@@ -29,7 +29,7 @@ Partial Public Class frmSearch
 
         ' The active library is saved here, switched to t for the definitions below, and restored
         ' at the end, so these names land only in thread t.
-        e = uCalcVBNET.uCalc(uCalcEvents.GetCurrentScript, "", 0, 0, 0, 0)
+        ActiveLibrary = uCalcVBNET.uCalc(uCalcEvents.GetCurrentScript, "", 0, 0, 0, 0)
         uCalcVBNET.uCalc(uCalcEvents.ActivateLibrary, "", t, 0, 0, 0)
 
         FileNameVariable = ucDefineVariable("SelectedFile As String")
@@ -48,7 +48,7 @@ Partial Public Class frmSearch
 
         ucDefineFunction("Set(Item As String, ValueStr As String = """") As String = Set(Item, 0, ValueStr)")
         ucDefineFunction("Do(Item As String, ValueStr As String = """") As String = Set(Item, 0, ValueStr)")
-        uCalcVBNET.uCalc(uCalcEvents.ActivateLibrary, "", e, 0, 0, 0)
+        uCalcVBNET.uCalc(uCalcEvents.ActivateLibrary, "", ActiveLibrary, 0, 0, 0)
 
     End Sub
 
@@ -58,21 +58,21 @@ Partial Public Class frmSearch
     ''' handles of 0. Otherwise it runs and parses each block into handles on the script thread.
     ''' </summary>
     Public Sub FileTypeSetup(ByVal FileTypesDetails As FileTypesDetailsClass, QuickLoad As Boolean)
-        Dim e As String
+        Dim BlockName As String
         Dim Command As String
         ' Blocks read before any "Script Language" block, or in a file without one, use the
         ' initial handle of 0.
         Dim ThreadHandle As Integer
         Dim ScriptLanguageName As String = ""
 
-        e = ""
+        BlockName = ""
         Dim FileSetup As String = File.ReadAllText(FileTypesDetails.FileName)
         Do
-            ' e receives the block name. The loop ends only once GetCodeBlock has consumed all of
+            ' BlockName receives the name. The loop ends only once GetCodeBlock has consumed all of
             ' FileSetup.
-            Command = GetCodeBlock(FileSetup, e)
+            Command = GetCodeBlock(FileSetup, BlockName)
 
-            Select Case e
+            Select Case BlockName
 
                 Case "Script Language"
                     If Not QuickLoad Then
@@ -108,9 +108,9 @@ Partial Public Class frmSearch
                     If Not QuickLoad Then
                         ' Assigning by key replaces the 0 placeholder the quick pass added for
                         ' this caption. An empty block leaves the handle at 0.
-                        If Command.Length > 0 Then FileTypesDetails.OpenAs(e) = ucParse(vbCrLf + Command, 0, ThreadHandle)
+                        If Command.Length > 0 Then FileTypesDetails.OpenAs(BlockName) = ucParse(vbCrLf + Command, 0, ThreadHandle)
                     Else
-                        FileTypesDetails.OpenAs.Add(e, 0)
+                        FileTypesDetails.OpenAs.Add(BlockName, 0)
                     End If
 
             End Select
@@ -125,7 +125,7 @@ Partial Public Class frmSearch
 
     Private Sub frmSearch_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim t As Integer = 0
+        Dim SelectedTab As Integer = 0
         Dim m As Integer = 0
         Dim FileName As String = ""
         Dim DirectoryName As String
@@ -152,7 +152,7 @@ Partial Public Class frmSearch
                 SaveSetup()
             End If
 
-            RunSetup(SetupFile, t)
+            RunSetup(SetupFile, SelectedTab)
 
             uCalcFMP = ucNewThread()
 
@@ -184,7 +184,7 @@ Partial Public Class frmSearch
 
             ' When sessions are not preserved, a leftover session file is removed rather than
             ' restored.
-            If GeneralSettings.PreserveSession Then RunSetup(LastSessionFile, t) Else If File.Exists(LastSessionFile) Then File.Delete(LastSessionFile)
+            If GeneralSettings.PreserveSession Then RunSetup(LastSessionFile, SelectedTab) Else If File.Exists(LastSessionFile) Then File.Delete(LastSessionFile)
 
             If m = 1 Then
                 Dim LastSlashPosition As Integer = FileName.LastIndexOf("\") + 1
@@ -197,8 +197,8 @@ Partial Public Class frmSearch
                 Next
             Else
                 ' At least one tab always exists after this. The saved index is clamped to the
-                ' tabs actually opened; for example, t = 5 with 3 tabs selects index 2.
-                If tabAllFiles.TabCount = 0 Then CreateNewTab("", "") Else tabAllFiles.SelectedIndex = Math.Min(t, tabAllFiles.TabCount - 1)
+                ' tabs actually opened; for example, SelectedTab = 5 with 3 tabs selects index 2.
+                If tabAllFiles.TabCount = 0 Then CreateNewTab("", "") Else tabAllFiles.SelectedIndex = Math.Min(SelectedTab, tabAllFiles.TabCount - 1)
             End If
 
             If GeneralSettings.DefinitionFiles.Count = 0 Then

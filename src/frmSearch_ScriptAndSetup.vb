@@ -53,7 +53,7 @@ Partial Public Class frmSearch
         uCalcVBNET.ucReturnLng(Expr, TC)
     End Sub
     Public Sub DoSet(ByVal Expr As Integer)
-        Dim BC As New Object
+        Dim Sender As New Object
 
         Dim Initialization As New System.EventArgs
 
@@ -61,15 +61,15 @@ Partial Public Class frmSearch
         Dim Correct As Boolean
 
         Dim Value As String
-        Dim what As String
+        Dim Item As String
 
         Condition = ucArgLng(Expr, 2)
 
         Correct = Condition <> 0
 
         Value = ucArgStr(Expr, 3)
-        what = ucArgStr(Expr, 1)
-        Select Case what
+        Item = ucArgStr(Expr, 1)
+        Select Case Item
             Case "MultiSearch"
                 If Correct Then
                     btnMultiSearch_Click(btnMultiSearchOpen, Initialization)
@@ -105,15 +105,15 @@ Partial Public Class frmSearch
                 mnu_uCalcPatterns.Checked = Correct
 
             Case "ClickFind"
-                btnFind_ButtonClick(BC, Initialization)
+                btnFind_ButtonClick(Sender, Initialization)
 
             Case "ReplaceNext"
                 FindMode = FindModeEnum.Replace
-                btnFind_ButtonClick(BC, Initialization)
+                btnFind_ButtonClick(Sender, Initialization)
 
 
             Case "ReplaceAll"
-                btnReplaceAll_Click(BC, Initialization)
+                btnReplaceAll_Click(Sender, Initialization)
 
             Case "SearchIn"
                 cmbSearchIn.Text = Value
@@ -157,7 +157,7 @@ Partial Public Class frmSearch
             Case "OpenTransform", "OpenSearchCriteria"
                 Value = OpenSearchCriteria(CheckuCalcPath(Value, False))
             Case "SaveTransform", "SaveSearchCriteria"
-                btnCriteriaSave_Click(BC, Initialization)
+                btnCriteriaSave_Click(Sender, Initialization)
             Case "GetText"
                 Value = TabDetails.rtbCurrentText.Text
             Case "GetRtf"
@@ -172,7 +172,7 @@ Partial Public Class frmSearch
 
             Case "ShowLineNumber"
                 TabDetails.Settings.ShowLineNumbers = Not Correct
-                lblLineNumbers_Click(BC, Initialization)
+                lblLineNumbers_Click(Sender, Initialization)
 
             Case "ClearecentFiles"
                 NodeRecentFiles.Nodes.Clear()
@@ -250,8 +250,8 @@ Partial Public Class frmSearch
 #End Region
     Public Sub SaveSetup()
         Dim AutoColor As String = ""
-        For Each cnt As Color In GeneralSettings.AutoColorIncrementList
-            AutoColor &= ", " & cnt.Name
+        For Each ListColor As Color In GeneralSettings.AutoColorIncrementList
+            AutoColor &= ", " & ListColor.Name
         Next
 
         Dim SetupLines As New List(Of String)
@@ -316,8 +316,8 @@ Partial Public Class frmSearch
 
                 Case "AutoColorList"
                     GeneralSettings.AutoColorIncrementList.Clear()
-                    For Each cnt As String In Value.Split(","c).ToList
-                        GeneralSettings.AutoColorIncrementList.Add(Color.FromName(Trim(cnt)))
+                    For Each ColorName As String In Value.Split(","c).ToList
+                        GeneralSettings.AutoColorIncrementList.Add(Color.FromName(Trim(ColorName)))
                     Next
 
                 Case "BackupFileName"

@@ -153,12 +153,12 @@ Partial Public Class frmSearch
         ' position does nothing.
         If RowA = RowB OrElse RowA <= 0 OrElse RowB <= 0 Then Exit Sub
 
-        Dim d = TabDetails.SearchData(RowA)
+        Dim Moved = TabDetails.SearchData(RowA)
         TabDetails.SearchData.RemoveAt(RowA)
         ' Insert runs on the list after RemoveAt, so a row dragged downward lands exactly on the
         ' row it was dropped on. For example, [G,a,b,c] moving 1 to 3 gives [G,b,c,a]. RowB must
         ' not exceed the last original index.
-        TabDetails.SearchData.Insert(RowB, d)
+        TabDetails.SearchData.Insert(RowB, Moved)
         tableSearch.SuspendLayout()
         UpdateSearchTable(RowB)
         tableSearch.ResumeLayout()
@@ -168,27 +168,27 @@ Partial Public Class frmSearch
 
     Private Sub radio_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
 
-        Dim t = TabDetails.SelectedSearchIndex
+        Dim SelectedRow = TabDetails.SelectedSearchIndex
         Dim newIndex = tableSearch.GetPositionFromControl(tableSearch.GetChildAtPoint(tableSearch.PointToClient(CType(sender, RadioButton).PointToScreen(e.Location)))).Row
-        MoveCriteria(t, newIndex)
+        MoveCriteria(SelectedRow, newIndex)
     End Sub
 
     Private Sub radio_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-        Dim t = TabDetails.SelectedSearchIndex
+        Dim SelectedRow = TabDetails.SelectedSearchIndex
         If e.KeyCode = Keys.Insert Then
 
             ' Insert moves the last criterion into the selected position, pushing the selected row
-            ' and those after it down by one. Focus then goes to row t, which now holds the moved
-            ' row.
+            ' and those after it down by one. Focus then goes to SelectedRow, which now holds the
+            ' moved row.
             MoveCriteria(TabDetails.SearchData.Count - 1, TabDetails.SelectedSearchIndex)
             TabDetails.SelectedSearchIndex = TabDetails.SearchData.Count - 1
             ProportionallyResizeCriteria()
-            TabDetails.SearchData(t).rtbFind.Focus()
+            TabDetails.SearchData(SelectedRow).rtbFind.Focus()
 
         ElseIf e.KeyCode = Keys.Delete Then
             ' Delete goes through the close handler so removal and rebuilding happen in one place.
             ' The general row's close label is the header's x, which removes all criteria.
-            lblCloseCriteria_Click(If(t = 0, lblCloseCriteria, TabDetails.SearchData(t).lblClose), New EventArgs)
+            lblCloseCriteria_Click(If(SelectedRow = 0, lblCloseCriteria, TabDetails.SearchData(SelectedRow).lblClose), New EventArgs)
 
         End If
     End Sub

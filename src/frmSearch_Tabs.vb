@@ -165,9 +165,9 @@ Partial Public Class frmSearch
             lblTabCurrentX.Left = tabAllFiles.GetTabRect(tabAllFiles.SelectedIndex).Right - lblTabCurrentX.Width - 3
             ' The branches below may change these flags. During a search they are restored so the
             ' running search keeps its state.
-            Dim mre, mpfs As Boolean
-            mre = TabDetails.MustReloadDefinitions
-            mpfs = TabDetails.MustPerformFullSearch
+            Dim MustReloadBefore, MustSearchBefore As Boolean
+            MustReloadBefore = TabDetails.MustReloadDefinitions
+            MustSearchBefore = TabDetails.MustPerformFullSearch
             If btnCommonSearch.Checked Then
             ElseIf cmbSearchIn.SelectedIndex = 2 Then
                 PrepareForOpenSearch(PrepareForSaveSearch(0L), False)
@@ -176,10 +176,10 @@ Partial Public Class frmSearch
                 UpdateDefinitionGrid(TabDetails.Definitions, False)
             End If
             If IsPerformingSearch Then
-                TabDetails.MustReloadDefinitions = mre
+                TabDetails.MustReloadDefinitions = MustReloadBefore
             End If
             If IsPerformingSearch Then
-                TabDetails.MustPerformFullSearch = mpfs
+                TabDetails.MustPerformFullSearch = MustSearchBefore
             End If
 
             If cmbSearchIn.SelectedIndex <> 2 Then
