@@ -221,7 +221,7 @@ Partial Public Class frmSearch
         End If
     End Sub
 
-    Private Sub lbltabAllFiles_MouseLeave(sender As Object, e As EventArgs) Handles tabAllFiles.MouseLeave
+    Private Sub tabAllFiles_MouseLeave(sender As Object, e As EventArgs) Handles tabAllFiles.MouseLeave
         TabHover = False
     End Sub
 
