@@ -4,14 +4,6 @@ Partial Public Class frmSearch
 
     Inherits System.Windows.Forms.Form
 
-#Region " Designer Instantiated "
-
-#End Region
-
-#Region " Private Methods "
-
-#End Region
-
 #Region " Internal Methods "
 
     Private Sub ucFind(Optional ByVal Start As Integer = 1, _
@@ -717,12 +709,6 @@ Partial Public Class frmSearch
             Cursor = Cursors.Default
         End If
     End Sub
-#End Region
-
-#Region " Properties "
-
-    'Stores searches
-
 #End Region
 
 End Class

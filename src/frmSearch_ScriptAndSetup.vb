@@ -244,10 +244,6 @@ Partial Public Class frmSearch
 
     End Sub
 
-#Region "file types"
-
-
-#End Region
     Public Sub SaveSetup()
         Dim AutoColor As String = ""
         For Each ListColor As Color In GeneralSettings.AutoColorIncrementList
