@@ -232,7 +232,7 @@ Partial Public Class frmSearch
                 UpdateSearchTable(-1)
                 UpdateDefinitionGrid(TabDetails.Definitions, False)
 
-                Find(0, SearchResultsTabDetails.FileSearchResult_LineData(ResultLine).nth, 1, -1, uc_Find)
+                Find(JumpTo_nth, SearchResultsTabDetails.FileSearchResult_LineData(ResultLine).nth, 1, -1, uc_Find)
 
                 cmbSearchIn.SelectedIndex = 3
                 TabDetails.MustPerformFullSearch = False

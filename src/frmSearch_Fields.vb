@@ -20,7 +20,7 @@ Partial Public Class frmSearch
     Private ProductNameAndVersion As String = ucProductName & " " & ucProductVersion
 
     Private uCalcPath As New List(Of String)
-    Private LastDirection As Integer = 1
+    Private LastDirection As Integer = Forward
     Private CurrentCriteriaFile As String = ""
 
     Private TableControls As New List(Of Control)

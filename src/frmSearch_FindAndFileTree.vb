@@ -8,7 +8,7 @@ Partial Public Class frmSearch
     ''' <summary>
     ''' ucFindChoice uc_Find searches, uc_FindReplace replaces and uc_FindFilter filters, as the status
     ''' texts below show.
-    ''' Direction is -1, 0 or 1 as the buttons pass it.
+    ''' Direction is Backward, JumpTo_nth or Forward as the buttons pass it.
     ''' </summary>
     Friend Sub Find(ByVal Direction As Integer, Optional ByVal ToNth As Integer = 0, Optional ByVal Start As Integer = 1, Optional ByVal Limit As Integer = -1, Optional ByVal ucFindChoice As Integer = uc_Find)
 
@@ -130,9 +130,9 @@ Partial Public Class frmSearch
                 TabDetails = SearchResultsTabDetails
                 TabDetails.IsHighlighted = True
 
-                ' After a file search, always jump to the first result, the same as Find(0, 1)
+                ' After a file search, always jump to the first result, the same as Find(JumpTo_nth, 1)
                 ' from the Find First button.
-                Direction = 0
+                Direction = JumpTo_nth
                 ToNth = 1
 
             Else
@@ -201,18 +201,18 @@ Partial Public Class frmSearch
 
 
     ''' <summary>
-    ''' LastDirection is -1 for previous and 1 for next, and the tooltip wording is swapped to
-    ''' match.
+    ''' LastDirection is Backward for previous and Forward for next, and the tooltip wording is
+    ''' swapped to match.
     ''' </summary>
     Private Sub btnFindPrevorNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFindPrevious.Click, btnFindNext.Click
 
         If sender Is btnFindPrevious Then
-            LastDirection = -1
+            LastDirection = Backward
         Else
-            LastDirection = 1
+            LastDirection = Forward
         End If
 
-        If LastDirection = -1 Then
+        If LastDirection = Backward Then
             btnFind.ToolTipText = btnFind.ToolTipText.Replace("next", "previous")
         Else
             btnFind.ToolTipText = btnFind.ToolTipText.Replace("previous", "next")
@@ -222,11 +222,11 @@ Partial Public Class frmSearch
     End Sub
 
     Private Sub btnFindFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFindFirst.Click
-        Find(0, 1)
+        Find(JumpTo_nth, 1)
     End Sub
 
     Private Sub btnFindFirst_DoubleClick(sender As System.Object, e As System.EventArgs) Handles btnFindFirst.DoubleClick
-        Find(0, 1)
+        Find(JumpTo_nth, 1)
         ' Selects the first tab that has any matches. TabDetails is reassigned on every pass, and
         ' ends on the selected tab's.
         For I As Integer = 0 To (tabAllFiles.TabCount - 1)
@@ -248,7 +248,7 @@ Partial Public Class frmSearch
 
     Private Sub btnFindLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFindLast.Click
         ' Find Last passes ToNth -1, while Find First passes 1.
-        Find(0, -1)
+        Find(JumpTo_nth, -1)
     End Sub
 
     Private Sub txtFind_nth_Click(sender As System.Object, e As System.EventArgs) Handles txtFind_nth.Click
@@ -274,7 +274,7 @@ Partial Public Class frmSearch
 
         ' The limit is the full length of the copied text, so the whole document is processed in
         ' the new tab.
-        Find(1, , , TabDetails.rtbCurrentText.TextLength, TransformOrFilter)
+        Find(Forward, , , TabDetails.rtbCurrentText.TextLength, TransformOrFilter)
 
         IsReplaceAll = False
 

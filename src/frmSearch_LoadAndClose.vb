@@ -428,7 +428,7 @@ Partial Public Class frmSearch
             ' then the next match is found.
             If TabDetails.rtbCurrentText.SelectionLength > 0 Then
                 TabDetails.MustPerformFullSearch = True
-                Find(1, 0, CurrentPosition, TabDetails.rtbCurrentText.SelectionStart + +TabDetails.rtbCurrentText.SelectionLength, MatchCheckEnum.ReplaceButtonClick)
+                Find(Forward, 0, CurrentPosition, TabDetails.rtbCurrentText.SelectionStart + +TabDetails.rtbCurrentText.SelectionLength, MatchCheckEnum.ReplaceButtonClick)
                 TabDetails.MustPerformFullSearch = True
                 TabDetails.rtbCurrentText.Select(CurrentPosition + TabDetails.rtbCurrentText.SelectionLength, 0)
             End If

@@ -58,7 +58,7 @@ Partial Public Class frmSearch
         If StopNow Or TotalMatches = 0 Then Exit Sub    'If the program is set to stopNow, or matchList.count = 0, then exit sub, this program doesn't loop
         'NOTE: whenever changing this function, try changing the rtbCurrentText_TextChanged( instead, because that code is lighter than this function is.
         Dim i As Integer
-        If Direction = 0 Then
+        If Direction = JumpTo_nth Then
             TabDetails.nth = ToNth
         Else
             ' With a match already selected, stepping is relative to its index. With no selection,
@@ -66,7 +66,7 @@ Partial Public Class frmSearch
             If TabDetails.rtbCurrentText.SelectionLength > 0 Then
                 TabDetails.nth += Direction
             Else
-                If Direction = -1 Then  'If going back, then limit the results to only before (index < [first coordinate after matchloc]).  Because if a match is found in the same index as matchloc, something will be skipped.
+                If Direction = Backward Then  'If going back, then limit the results to only before (index < [first coordinate after matchloc]).  Because if a match is found in the same index as matchloc, something will be skipped.
                     ' If no match precedes the caret, i ends at 0. The wrap/clamp step below turns
                     ' that into the last match or sets NoMoreFound.
                     For i = TotalMatches To 1 Step -1

@@ -122,20 +122,20 @@ Partial Public Class frmSearch
                 If Condition = 0 Then
                     txtFind_nth.Text = Value
                 Else
-                    Find(0, CInt(txtFind_nth.Text), 1, -1, uc_Find)
+                    Find(JumpTo_nth, CInt(txtFind_nth.Text), 1, -1, uc_Find)
                 End If
 
             Case "FindMode"
                 FindMode = CType([Enum].Parse(GetType(FindModeEnum), Value), FindModeEnum)
 
             Case "FindFirst"
-                Find(0, 1, 1, -1, uc_Find)
+                Find(JumpTo_nth, 1, 1, -1, uc_Find)
             Case "FindPrevious"
                 btnFindPrevorNext_Click(btnFindPrevious, Initialization)
             Case "FindNext"
                 btnFindPrevorNext_Click(btnFindNext, Initialization)
             Case "FindLast"
-                Find(0, -1, 1, -1, uc_Find)
+                Find(JumpTo_nth, -1, 1, -1, uc_Find)
 
             Case "FindWrap"
                 chkFindWrap.Checked = Correct

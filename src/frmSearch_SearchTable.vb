@@ -517,9 +517,9 @@ Partial Public Class frmSearch
 
     Private Sub toolstripNavigate_MouseWheel(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles toolstripNavigate.MouseWheel
         If e.Delta > 0 Then
-            Find(-1, 0, 1, -1, uc_Find)
+            Find(Backward, 0, 1, -1, uc_Find)
         Else
-            Find(1, 0, 1, -1, uc_Find)
+            Find(Forward, 0, 1, -1, uc_Find)
         End If
         ' Keeps the found selection visible while focus moves to txtFind_nth.
         If TabDetails.rtbCurrentText.HideSelection Then TabDetails.rtbCurrentText.HideSelection = False

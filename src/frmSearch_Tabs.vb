@@ -296,7 +296,7 @@ Partial Public Class frmSearch
             If value = FindModeEnum.Find OrElse MultiSearch Then cmbReplace.Visible = False
             lblToolStripReplace.Visible = cmbReplace.Visible
             TabDetails.MustPerformFullSearch = True
-            LastDirection = 1 '// for MultiSEarch
+            LastDirection = Forward '// for MultiSEarch
             If value = FindModeEnum.Find Then
                 btnFind.ToolTipText = "Click here to perform a search."
                 ' In Find mode the replace column collapses to zero width. Other modes give it the
@@ -433,7 +433,7 @@ Partial Public Class frmSearch
             End If
 
             If txtFind_nth.Focused Then
-                Find(0, CInt(txtFind_nth.Text), 1, -1, uc_Find)
+                Find(JumpTo_nth, CInt(txtFind_nth.Text), 1, -1, uc_Find)
             Else
                 GoToRowCol(sender)
             End If
@@ -501,7 +501,7 @@ Partial Public Class frmSearch
         TabDetails.rtbCurrentText.SelectionLength = 0
         timerIncrementalSearch.Stop()
         IncrementalSearchNext = True
-        Find(1, 0, 1, -1, uc_Find)
+        Find(Forward, 0, 1, -1, uc_Find)
     End Sub
 
     Private Sub cmbFind_TextChanged(sender As System.Object, e As System.EventArgs) Handles cmbFind.TextChanged, cmbReplace.TextChanged
