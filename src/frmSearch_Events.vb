@@ -114,7 +114,7 @@ Partial Public Class frmSearch
             End If
 
             'Now, if the global stopafter definition is set to all, we can optimize this.
-            If cmbSearchIn.SelectedIndex = 3 Then
+            If cmbSearchIn.SelectedIndex = SearchIn.FilesOnThePC Then
                 ' When searching files, the limit is the smaller of StopAfter and MaxHitsPerFile,
                 ' where -1 means no limit. For example, StopAfter 100 with MaxHitsPerFile 10 gives
                 ' 10, and StopAfter -1 gives MaxHitsPerFile.
@@ -141,14 +141,14 @@ Partial Public Class frmSearch
             cmbFind.Focus()
         End If
 
-        ' With index 3 the file search does its own per-file uCalc calls. The counts, log entry
+        ' With FilesOnThePC the file search does its own per-file uCalc calls. The counts, log entry
         ' and match cache below are skipped.
-        If cmbSearchIn.SelectedIndex = 3 Then Exit Sub
+        If cmbSearchIn.SelectedIndex = SearchIn.FilesOnThePC Then Exit Sub
 
 
-        ' CInt(True) is -1 in VB, so the last argument is -1 when searching the current tab (index
-        ' 0) and 0 otherwise.
-        uCalcVBNET.uCalc(ucFindChoice, TabDetails.rtbCurrentText.Text, Start, Limit, CInt(cmbSearchIn.SelectedIndex = 0))
+        ' CInt(True) is -1 in VB, so the last argument is -1 when searching HighlightedText
+        ' and 0 otherwise.
+        uCalcVBNET.uCalc(ucFindChoice, TabDetails.rtbCurrentText.Text, Start, Limit, CInt(cmbSearchIn.SelectedIndex = SearchIn.HighlightedText))
 
         If ucFindChoice = uc_FindReplace OrElse ucFindChoice = uc_FindFilter Then
             'this function does its own highlighting
@@ -222,7 +222,7 @@ Partial Public Class frmSearch
             Dim FoundFile As New FileInfo(SearchResultsTabDetails.FileSearchResult_LineData(ResultLine).FoundFile)
             If FoundFile.Exists Then
                 CreateNewTab(FoundFile.FullName, "")
-                cmbSearchIn.SelectedIndex = 1
+                cmbSearchIn.SelectedIndex = SearchIn.CurrentFile
 
                 ' The new tab shares the results tab's SearchData and uCalc handle, so Find runs
                 ' with the same patterns that produced the result.
@@ -234,7 +234,7 @@ Partial Public Class frmSearch
 
                 Find(JumpTo_nth, SearchResultsTabDetails.FileSearchResult_LineData(ResultLine).nth, 1, -1, uc_Find)
 
-                cmbSearchIn.SelectedIndex = 3
+                cmbSearchIn.SelectedIndex = SearchIn.FilesOnThePC
                 TabDetails.MustPerformFullSearch = False
             End If
         End If

@@ -44,7 +44,7 @@ Partial Public Class frmSearch
                 btnStatus.Text = "Filtering text"
             End If
 
-            If cmbSearchIn.SelectedIndex = 2 Then
+            If cmbSearchIn.SelectedIndex = SearchIn.AllOpenFiles Then
                 ' Every open tab is searched with uc_Find, whatever ucFindChoice is.
                 For I As Integer = 0 To (tabAllFiles.TabCount - 1)
                     tabAllFiles.SelectedIndex = I
@@ -54,7 +54,7 @@ Partial Public Class frmSearch
                 Next
 
 
-            ElseIf cmbSearchIn.SelectedIndex = 3 Then
+            ElseIf cmbSearchIn.SelectedIndex = SearchIn.FilesOnThePC Then
 
                 If TabDetails.TabName = "Search Result" AndAlso mnuIncrementalSearch.Checked = True Then
                     ' Repeated incremental file searches close the current result tab before a new
@@ -348,11 +348,11 @@ Partial Public Class frmSearch
             Exit Sub
         End If
         TabDetails.MustPerformFullSearch = True
-        ' Column 6 is collapsed in every mode except file search (index 3), which restores the
+        ' Column 6 is collapsed in every mode except file search (FilesOnThePC), which restores the
         ' saved width.
         tableSearch.ColumnStyles(6).SizeType = SizeType.Absolute
         tableSearch.ColumnStyles(6).Width = 0
-        If cmbSearchIn.SelectedIndex = 3 Then
+        If cmbSearchIn.SelectedIndex = SearchIn.FilesOnThePC Then
             tableSearch.ColumnStyles(6).SizeType = SizeType.AutoSize
             tableSearch.ColumnStyles(6).Width = ColumnStyle6Width
 
@@ -363,7 +363,7 @@ Partial Public Class frmSearch
             btnProperties.Checked = True
 
 
-        ElseIf cmbSearchIn.SelectedIndex = 2 Then
+        ElseIf cmbSearchIn.SelectedIndex = SearchIn.AllOpenFiles Then
 
             'Forces GetNthAndNext to be called from the beginning of the file when transforming
             For Each tab As TabPage In tabAllFiles.TabPages
@@ -372,7 +372,7 @@ Partial Public Class frmSearch
         End If
 
         ' The file tree shows checkboxes only in file search mode.
-        If Not cmbSearchIn.SelectedIndex = 3 Then
+        If Not cmbSearchIn.SelectedIndex = SearchIn.FilesOnThePC Then
             trvFileList.CheckBoxes = False
         End If
 

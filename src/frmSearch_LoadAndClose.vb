@@ -169,7 +169,7 @@ Partial Public Class frmSearch
             tabAllFiles.TabPages.Clear()
             MultiSearch = False
 
-            cmbSearchIn.SelectedIndex = 1
+            cmbSearchIn.SelectedIndex = SearchIn.CurrentFile
             splitFileAndSearch.Panel1Collapsed = True
 
             FindMode = FindModeEnum.Find
@@ -413,7 +413,7 @@ Partial Public Class frmSearch
     Private Sub btnFind_ButtonClick(sender As Object, e As EventArgs) Handles btnFind.ButtonClick
         ' These are the operations we will perform when the user clicks
 
-        If FindMode = FindModeEnum.Find OrElse cmbSearchIn.SelectedIndex = 3 Then
+        If FindMode = FindModeEnum.Find OrElse cmbSearchIn.SelectedIndex = SearchIn.FilesOnThePC Then
             TabDetails.MustPerformFullSearch = True
             Find(LastDirection, 0, 1, -1, MatchCheckEnum.FindNextFromF3)
         ElseIf FindMode = FindModeEnum.Filter Then

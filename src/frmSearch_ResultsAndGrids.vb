@@ -22,8 +22,8 @@ Partial Public Class frmSearch
     Friend Sub SaveMatchCache(ByVal t As Integer)
         Dim Match As MatchesCacheClass
         Dim Start As Integer = 1
-        If cmbSearchIn.SelectedIndex = 1 Then
-            ' Searching in mode 1 fills the cache a piece at a time from CheckForStopFunc, so only
+        If cmbSearchIn.SelectedIndex = SearchIn.CurrentFile Then
+            ' Searching in CurrentFile fills the cache a piece at a time from CheckForStopFunc, so only
             ' entries beyond those already cached are appended.
             Start = MatchList.Count
         End If
@@ -115,8 +115,8 @@ Partial Public Class frmSearch
     End Sub
     Private Sub HighlightIndividual(ByVal x As Integer)
         Dim TabDetailsUsed As TabDetailsObj
-        ' Mode 3 shows results in the search-results tab, not the current document.
-        If cmbSearchIn.SelectedIndex = 3 Then
+        ' FilesOnThePC shows results in the search-results tab, not the current document.
+        If cmbSearchIn.SelectedIndex = SearchIn.FilesOnThePC Then
             TabDetailsUsed = SearchResultsTabDetails
         Else
             TabDetailsUsed = TabDetails
@@ -179,10 +179,10 @@ Partial Public Class frmSearch
     Private Function CheckForStopFunc(ByVal FindContext As Integer, ByVal t As Integer) As Integer
         If FindContext = 1 Then
             ' Matches are cached and highlighted as they are found only during the first 500 ms of
-            ' a mode-1 search. After that, the work is left to HighlightResultsIfNecessary.
+            ' a CurrentFile search. After that, the work is left to HighlightResultsIfNecessary.
             If MyStopWatch.ElapsedMilliseconds < 500 Then
                 If mnuHighlightResults.Checked Then
-                    If cmbSearchIn.SelectedIndex = 1 Then
+                    If cmbSearchIn.SelectedIndex = SearchIn.CurrentFile Then
                         SaveMatchCache(t)
                         If MatchList.Count > 1 Then
                             HighlightIndividual(MatchList.Count - 1)
@@ -215,7 +215,7 @@ Partial Public Class frmSearch
         Dim NotFoundError As Boolean
         If TotalMatches = 0 Or NoMoreFound Then
             ' In file search, the number of files found is shown in place of match counts.
-            If cmbSearchIn.SelectedIndex = 3 And NodeFilesFound.Nodes.Count > 0 Then
+            If cmbSearchIn.SelectedIndex = SearchIn.FilesOnThePC And NodeFilesFound.Nodes.Count > 0 Then
                 txtFind_nth.Text = CStr(NodeFilesFound.Nodes.Count)
                 lblTotalFound.Text = " of " & txtFind_nth.Text
             Else
@@ -296,7 +296,7 @@ Partial Public Class frmSearch
         If FirstRun Then Property_Grid.SelectedGridItem.Expanded = False
 
         SelectPropertyGridItem("C. Files")
-        Property_Grid.SelectedGridItem.Expanded = (cmbSearchIn.SelectedIndex = 3)
+        Property_Grid.SelectedGridItem.Expanded = (cmbSearchIn.SelectedIndex = SearchIn.FilesOnThePC)
 
         SelectPropertyGridItem("D. Filter")
         Property_Grid.SelectedGridItem.Expanded = (FindMode = FindModeEnum.Filter)

@@ -169,7 +169,7 @@ Partial Public Class frmSearch
             MustReloadBefore = TabDetails.MustReloadDefinitions
             MustSearchBefore = TabDetails.MustPerformFullSearch
             If btnCommonSearch.Checked Then
-            ElseIf cmbSearchIn.SelectedIndex = 2 Then
+            ElseIf cmbSearchIn.SelectedIndex = SearchIn.AllOpenFiles Then
                 PrepareForOpenSearch(PrepareForSaveSearch(0L), False)
             Else
                 UpdateSearchTable(-1)
@@ -182,7 +182,7 @@ Partial Public Class frmSearch
                 TabDetails.MustPerformFullSearch = MustSearchBefore
             End If
 
-            If cmbSearchIn.SelectedIndex <> 2 Then
+            If cmbSearchIn.SelectedIndex <> SearchIn.AllOpenFiles Then
                 ' searchIn is not ResultsWindow
                 TotalMatches = TabDetails.OccurenceCount
             End If
