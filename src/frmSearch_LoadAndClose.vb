@@ -492,7 +492,7 @@ Partial Public Class frmSearch
         If I = gridDefinitions.RowCount - 1 Then
             UpdateDefinitionGrid(DefinitionList(-1) + vbLf + Item, True)
         End If
-        gridDefinitions.Item(0, I).Value = Enabled
+        gridDefinitions.Item(grdDef.Enabled, I).Value = Enabled
     End Sub
 
     Private Sub SetDefaultDefnitions()

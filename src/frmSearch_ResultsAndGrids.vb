@@ -316,16 +316,16 @@ Partial Public Class frmSearch
             If Index = -1 OrElse Index = r Then
                 ' Unchecked rows are written with a leading "##", which UpdateDefinitionGrid reads
                 ' back as unchecked.
-                If CBool(gridDefinitions(0, r).Value) = False Then    'CheckBoxCell
+                If CBool(gridDefinitions(grdDef.Enabled, r).Value) = False Then    'CheckBoxCell
                     Str &= "##"
                 End If
-                Str &= CStr(gridDefinitions(1, r).Value)  'Define's value ie Token1, setfind, settokens, etc.
-                If CStr(gridDefinitions(2, r).Value) <> "" Then Str = Str & ": " & CStr(gridDefinitions(2, r).Value) 'Value1 of gridDefinitions
-                If CStr(gridDefinitions(1, r).Value) <> "" AndAlso CStr(gridDefinitions(1, r).Value).StartsWith("Token") Then Str &= " ~~ "
-                If CStr(gridDefinitions(3, r).Value) <> "" AndAlso Not Str.EndsWith(" ~~ ") Then Str &= " = "
-                Str &= CStr(gridDefinitions(3, r).Value)  'Value2 of gridDefinitions
-                If CStr(gridDefinitions(4, r).Value) <> "" Then Str = Str & " ~~ Properties: uc" & CStr(gridDefinitions(4, r).Value)    'PropertyCell
-                If CStr(gridDefinitions(5, r).Value) <> "" Then Str = Str & " ~~ # " & CStr(gridDefinitions(5, r).Value)    'Comment
+                Str &= CStr(gridDefinitions(grdDef.Define, r).Value)  'Define's value ie Token1, setfind, settokens, etc.
+                If CStr(gridDefinitions(grdDef.Value1, r).Value) <> "" Then Str = Str & ": " & CStr(gridDefinitions(grdDef.Value1, r).Value) 'Value1 of gridDefinitions
+                If CStr(gridDefinitions(grdDef.Define, r).Value) <> "" AndAlso CStr(gridDefinitions(grdDef.Define, r).Value).StartsWith("Token") Then Str &= " ~~ "
+                If CStr(gridDefinitions(grdDef.Value2, r).Value) <> "" AndAlso Not Str.EndsWith(" ~~ ") Then Str &= " = "
+                Str &= CStr(gridDefinitions(grdDef.Value2, r).Value)  'Value2 of gridDefinitions
+                If CStr(gridDefinitions(grdDef.Properties, r).Value) <> "" Then Str = Str & " ~~ Properties: uc" & CStr(gridDefinitions(grdDef.Properties, r).Value)    'PropertyCell
+                If CStr(gridDefinitions(grdDef.Comment, r).Value) <> "" Then Str = Str & " ~~ # " & CStr(gridDefinitions(grdDef.Comment, r).Value)    'Comment
                 Str &= vbNewLine
             End If
         Next
@@ -356,7 +356,7 @@ Partial Public Class frmSearch
             ' Lines starting with "##" leave the checkbox at its default, which DefinitionList
             ' writes back as "##".
             If Not Text.StartsWith("##") Then
-                gridDefinitions(0, r).Value = True 'If member &empty int, then by default it is checked.  CheckBoxCell
+                gridDefinitions(grdDef.Enabled, r).Value = True 'If member &empty int, then by default it is checked.  CheckBoxCell
             End If
 
             'Next issue is that by calling the 2nd field with the "~~ " this supposedly means it only has 1 field, but I'm checking Val(Text) + allowing text
@@ -369,14 +369,14 @@ Partial Public Class frmSearch
                 'Order of the definitions is
                 '~~ Token1: tokendef = Ucalcdef  ~~ Properties: uc1hd  ~~ # comments
                 If StringDef.StartsWith("Properties: ") Then    'Properties
-                    gridDefinitions(4, r).Value = Remain(StringDef, "uc") 'get the rest of text after "uc"
+                    gridDefinitions(grdDef.Properties, r).Value = Remain(StringDef, "uc") 'get the rest of text after "uc"
                 ElseIf StringDef.StartsWith("# ") Then 'Comments
-                    gridDefinitions(5, r).Value = Remain(StringDef, "# ").Trim
+                    gridDefinitions(grdDef.Comment, r).Value = Remain(StringDef, "# ").Trim
                     ' A comment ends the row, so any segments after it are not read.
                     Text = "" 'End of row
                 ElseIf StringDef.StartsWith("Token") Then   'Tokens  ~~ Token1: token_def = Ucalcdef
-                    gridDefinitions(1, r).Value = Extract(StringDef, ":").Trim
-                    gridDefinitions(2, r).Value = Remain(StringDef, ":").Trim
+                    gridDefinitions(grdDef.Define, r).Value = Extract(StringDef, ":").Trim
+                    gridDefinitions(grdDef.Value1, r).Value = Remain(StringDef, ":").Trim
 
                     StringDef = Extract(Text, "~~").Trim
                     If StringDef.Length Then
@@ -386,18 +386,18 @@ Partial Public Class frmSearch
                         ' pass of the loop.
                         If Not (StringDef.StartsWith("# ") OrElse Mid(StringDef, 2, 1).ToLower <> Mid(StringDef, 2, 1).ToUpper) Then
                             Text = Remain(Text, "~~").Trim
-                            gridDefinitions(3, r).Value = StringDef
+                            gridDefinitions(grdDef.Value2, r).Value = StringDef
                         End If
                     End If
                 Else    'Definitions/formulas
                     ' "Define: Value1 = Value2" is split into three cells. Without a colon, the
                     ' whole segment goes to Value2.
                     If InStr(StringDef, ":") > 0 Then
-                        gridDefinitions(1, r).Value = Extract(StringDef, ":").Trim
-                        gridDefinitions(2, r).Value = Extract(Remain(StringDef, ":"), " = ").Trim
-                        gridDefinitions(3, r).Value = Remain(StringDef, " = ").Trim
+                        gridDefinitions(grdDef.Define, r).Value = Extract(StringDef, ":").Trim
+                        gridDefinitions(grdDef.Value1, r).Value = Extract(Remain(StringDef, ":"), " = ").Trim
+                        gridDefinitions(grdDef.Value2, r).Value = Remain(StringDef, " = ").Trim
                     Else
-                        gridDefinitions(3, r).Value = StringDef
+                        gridDefinitions(grdDef.Value2, r).Value = StringDef
                     End If
                 End If
             End While
