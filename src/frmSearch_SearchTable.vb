@@ -228,7 +228,7 @@ Partial Public Class frmSearch
     End Sub
 
     Private Sub PassLabel_Click(ByVal sender As Object, ByVal e As EventArgs)
-        SearchCriteria_Enter(DirectCast(sender, Control), e)
+        SearchCriteria_Enter(sender, e)
 
         SelectPropertyGridItem("E. Other criteria")
         ' The category is expanded so the Pass entry beneath it is shown before it is selected.
@@ -239,7 +239,7 @@ Partial Public Class frmSearch
     End Sub
 
     Private Sub lblIncludeExclude_Click(ByVal sender As Object, ByVal e As EventArgs)
-        SearchCriteria_Enter(DirectCast(sender, Control), e)
+        SearchCriteria_Enter(sender, e)
         TabDetails.MustPerformFullSearch = True
         With TabDetails.SearchData(TabDetails.SelectedSearchIndex)
             .Exclude = Not .Exclude
@@ -274,7 +274,7 @@ Partial Public Class frmSearch
         Else
             ' Selects the row that owns this close label, so the removal below targets it rather
             ' than the previously selected row.
-            SearchCriteria_Enter(DirectCast(sender, Control), e)
+            SearchCriteria_Enter(sender, e)
             TabDetails.SearchData.RemoveAt(TabDetails.SelectedSearchIndex)
         End If
 
@@ -286,7 +286,7 @@ Partial Public Class frmSearch
     End Sub
 
     Private Sub lblColor_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        SearchCriteria_Enter(DirectCast(sender, Control), e)
+        SearchCriteria_Enter(sender, e)
 
         With TabDetails.SearchData(TabDetails.SelectedSearchIndex)
             Dim colorDialog As New ColorDialog With {.Color = TabDetails.SearchData(TabDetails.SelectedSearchIndex).BackColor}
