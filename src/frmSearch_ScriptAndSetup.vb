@@ -47,10 +47,10 @@ Partial Public Class frmSearch
 
     End Sub
     Sub TransformationHandle(ByVal Expr As Integer)
-        Dim TC As Integer
-        TC = uCalcVBNET.uCalc(uCalcEnum.um_NewTransformation, "", 0, 0, 0, 0)
-        uCalcVBNET.uCalc(uCalcEnum.um_SetErrorString, "FileName:" & ucArgStr(Expr, 1), 0, 0, 0, TC)
-        uCalcVBNET.ucReturnLng(Expr, TC)
+        Dim Transformation As Integer
+        Transformation = uCalcVBNET.uCalc(uCalcEnum.um_NewTransformation, "", 0, 0, 0, 0)
+        uCalcVBNET.uCalc(uCalcEnum.um_SetErrorString, "FileName:" & ucArgStr(Expr, 1), 0, 0, 0, Transformation)
+        uCalcVBNET.ucReturnLng(Expr, Transformation)
     End Sub
     Public Sub DoSet(ByVal Expr As Integer)
         Dim Sender As New Object
